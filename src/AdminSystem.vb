@@ -188,7 +188,7 @@ Module AdminSystem
     ''' </summary>
     Private Function ccmdb_check(ByVal rstrSynergyDB As String) As Integer
         Dim lzSynergy As New SynergyFunctions
-        Dim lzMail As New ZalvaRen.Utilities.eMail
+        Dim lzMail As New eMail
         Dim lstrOutput As String
 
         lzMail.Subject = "Checking Synergy Database """ & rstrSynergyDB & """ Starting..."

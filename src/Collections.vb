@@ -735,7 +735,7 @@ End Class
         mstrValue = rzSerializedObject.Values.Item(1)
     End Sub
 
-    Public Function SerializeObject() As ZalvaRen.Utilities.SerializedObject Implements IWeltavelSerializable.SerializeObject
+    Public Function SerializeObject() As SerializedObject Implements IWeltavelSerializable.SerializeObject
         Return New SerializedObject(Me.GetType.Name, Nothing, mstrKey, mstrValue)
     End Function
 

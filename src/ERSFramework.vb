@@ -11,14 +11,14 @@ Imports System.Xml
 
 Public Interface IWeltavelSerializable
 
-    Function SerializeObject() As AdminSystem.SerializedObject
+    Function SerializeObject() As Global.AdminSystem.SerializedObject
 
 End Interface
 
 Public Interface IWeltavelSerializableXML
     Inherits IWeltavelSerializable
 
-    Function XMLSerializeObject(ByRef rzXMLSerializer As AdminSystem.WeltavelXMLSerializer) As XmlNode
+    Function XMLSerializeObject(ByRef rzXMLSerializer As Global.AdminSystem.WeltavelXMLSerializer) As XmlNode
 
 End Interface
 

@@ -35,6 +35,10 @@ End Class
 	Protected Sub New()
 	End Sub
 
+	Protected Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
+		Me.New(New SerializedObject(info.GetString("BASE")))
+	End Sub
+
 	Public Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext) Implements System.Runtime.Serialization.ISerializable.GetObjectData
 		' The whole list is stored as one string, the SerializeObject text, under the key "BASE".
 		info.AddValue("BASE", Me.SerializeObject.ToString(), GetType(String))
@@ -53,7 +57,7 @@ End Class
 	End Sub
 
 	Public Function SerializeObject() As SerializedObject Implements IWeltavelSerializable.SerializeObject
-		Dim lzSO As New SerializedObject(Me.GetType.Name)
+		Dim lzSO As New SerializedObject(Me.GetType.Name, Nothing)
 		Dim lZoMember As IWeltavelSerializable
 		Dim lstrValue As String
 		' Every member must implement IWeltavelSerializable. The result is named by the runtime
@@ -216,7 +220,7 @@ End Class
 	Public Function SerializeObject() As SerializedObject Implements IWeltavelSerializable.SerializeObject
 		' The result is named by the runtime type, so a KeyList serializes as "KeyList".
 		' SerializeData writes the same values with no name.
-		Dim lzoSerializedOutput As New SerializedObject(Me.GetType.Name)
+		Dim lzoSerializedOutput As New SerializedObject(Me.GetType.Name, Nothing)
 		Dim lstring As String
 		For Each lstring In Me
 			lzoSerializedOutput.Values.Add(lstring)
@@ -227,6 +231,10 @@ End Class
 #End Region
 
 #Region " SERIALIZATION - WELTAVEL SERIALIZABLE - BINARY "
+
+	Protected Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
+		Me.New(New SerializedObject(info.GetString("BASE")))
+	End Sub
 
 	Public Overridable Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext) Implements System.Runtime.Serialization.ISerializable.GetObjectData
 		' Only the items are stored, as SerializeObject text under "BASE"; the batch pointer is
