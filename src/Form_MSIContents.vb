@@ -185,15 +185,15 @@ Public Class Form_MSIContents
         Dim lstrReportData As String
 
         lobjRunProcess = New RunProcess()
-        lobjRunProcess.WorkingDirectory = System.IO.Path.GetFullPath(txtMSItoXML.Text)
+        lobjRunProcess.WorkingDirectory = System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(txtMSItoXML.Text))
         ' Unlike cmdGo, this always treats txtMSIPath as a folder and adds the combo file name.
-        lobjRunProcess.StartProcess(System.IO.Path.GetFileName(txtMSItoXML.Text), """" & txtMSIPath.Text & "\" & cboMSIFile.Text & """")
+        lobjRunProcess.StartProcess(txtMSItoXML.Text, """" & txtMSIPath.Text & "\" & cboMSIFile.Text & """")
         lstrOutput = lobjRunProcess.Output
         lstrError = lobjRunProcess.Error
 
         ' The report takes the MSI's name with ".xml", so "Weltavel Eval Setup.msi" gives
         ' "Weltavel Eval Setup.xml".
-        lstrReportFile = System.IO.Path.GetFullPath(txtMSItoXML.Text) & "\" & System.IO.Path.GetFileNameWithoutExtension(cboMSIFile.Text) & ".xml"
+        lstrReportFile = System.IO.Path.Combine(lobjRunProcess.WorkingDirectory, System.IO.Path.GetFileNameWithoutExtension(cboMSIFile.Text) & ".xml")
         ZalvaRen.Utilities.FileOperations.OpenFile(lstrReportFile, lstrReportData)
         ' Did we open the file?
         If lstrReportData <> "" Then

@@ -317,7 +317,7 @@ Public Class RunProcess
                 strLine = _p.StandardOutput.ReadLine()
                 If Not strLine Is Nothing Then
                     _OutputBuilder.Append(strLine)
-                    _OutputBuilder.Append(Environment.NewLine)
+                    _OutputBuilder.Append(vbCrLf)
                     ' Raised on the reader thread, not the UI thread. Handlers that touch Windows
                     ' Forms controls must marshal to the UI thread.
                     RaiseEvent OutputLine(strLine)
@@ -354,7 +354,7 @@ Public Class RunProcess
                 strLine = _p.StandardError.ReadLine
                 If Not strLine Is Nothing Then
                     _ErrorBuilder.Append(strLine)
-                    _ErrorBuilder.Append(Environment.NewLine)
+                    _ErrorBuilder.Append(vbCrLf)
                 Else
                     Threading.Thread.Sleep(0)
                 End If

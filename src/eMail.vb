@@ -52,6 +52,8 @@ Public Class eMail
                 Case Else
                     SmtpMail.SmtpServer = "smtp.gotadsl.co.uk"
             End Select
+            ' The environment variable AdminSystem_SmtpServer, when set, names the server instead.
+            If Environment.GetEnvironmentVariable("AdminSystem_SmtpServer") <> "" Then SmtpMail.SmtpServer = Environment.GetEnvironmentVariable("AdminSystem_SmtpServer")
 
             mzMailmsg.To = "recipient@company.example"
             mzMailmsg.From = "'Admin System' <no_reply_AdminSystem@company.example>"
