@@ -13,7 +13,6 @@ Public Class Form_Grid
         Me.grdData.Dock = System.Windows.Forms.DockStyle.Fill
         Me.grdData.Name = "grdData"
         Me.grdData.ReadOnly = True
-        Me.grdData.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
         Me.ClientSize = New System.Drawing.Size(800, 500)
         Me.Controls.Add(Me.grdData)
         Me.Name = "Form_Grid"
