@@ -26,8 +26,8 @@ Public Class Form_Grid
 
         Dim lobjForm As New Form_Grid
         lobjForm.Text = rstrTitle
-        lobjForm.grdData.DataSource = rzTable
         lobjForm.Show()
+        lobjForm.grdData.DataSource = rzTable
         Return lobjForm
 
     End Function
