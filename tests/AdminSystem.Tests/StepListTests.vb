@@ -1,0 +1,93 @@
+<Collection("Program")>
+Public Class StepListTests
+    Implements IDisposable
+
+    Private ReadOnly mzRun As RunFolder
+
+    Public Sub New(ByVal rzRun As RunFolder)
+        mzRun = rzRun
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RunFolder.CloseForms()
+    End Sub
+
+    Private Shared Function Items(ByVal rzList As ListView) As String()
+        Return rzList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & If(i.Checked, " [x]", " [ ]") & If(i.ForeColor = Drawing.Color.Blue, " done", "")).ToArray
+    End Function
+
+    Private Shared Function Synergy(ByVal rstrCommand As String) As String
+        Dim lzSynergy As New SynergyFunctions
+        lzSynergy.Ccm_Command(rstrCommand)
+        Return lzSynergy.Output
+    End Function
+
+    <Fact>
+    Public Sub CreateBaselineRunsEveryTickedStep()
+        Dim lstrInt As String = "P:\WorkAreas\propel\weltavel-3int\weltavel"
+        BaselineTests.LayWorkArea("W:\weltavel-3kestrel\Weltavel")
+        For Each lstrVersion As String In {"3int", "3uat"}
+            RunFolder.Lay("w:/Weltavel-" & lstrVersion & "/weltavel/weltavel_all.build", "<project><target name=""compile"" /></project>")
+        Next
+        For Each lstrFile As String In {"\weltavel_services\weltavel service setup\Release\Weltavel Service Setup.msi", "\weltavel_installer\weltavel GUI Client setup\Release\Weltavel GUI Client Setup.msi", "\weltavel_installer\weltavel eval setup\Release\Weltavel Eval Setup.msi", "\weltavel_server_utils\weltavel server utils setup\Release\weltavel server utils setup.msi", "\weltavel_backend\weltavel exits\bin\weltavel exits.dll", "\weltavel_backend\weltavel exits\bin\weltavel exits.pdb"}
+            RunFolder.Lay(lstrInt & lstrFile, lstrFile)
+        Next
+        RunFolder.Lay("w:\Weltavel-3int\weltavel\weltavel_services\weltavel service setup\Release\Weltavel Service Setup.msi")
+        RunFolder.Lay("W:/weltavel plugins it dev-1.1kestrel/weltavel plugins it dev/weltavel plugins it dev.build", "<project><target name=""compile"" /></project>")
+        RunFolder.Lay("W:\weltavel plugins it dev-1.1kestrel\weltavel plugins it dev\weltavel plugins IT Dev\bin\weltavel plugins IT Dev.dll", "plugin")
+        For Each lstrFile As String In {"AdminSystem.exe", "AdminSystem.pdb", "ZalvaRenUtilities.dll", "ZalvaRenUtilities.pdb"}
+            RunFolder.Lay("P:\WorkAreas\propel\adminsystem-1\adminsystem\adminsystem\bin\" & lstrFile)
+        Next
+        Dim lstrUATMsi As String = "P:\WorkAreas\propel\weltavel-3uat\weltavel\weltavel_installer\weltavel eval setup\Release\Weltavel Eval Setup.msi"
+        RunFolder.Lay(lstrUATMsi)
+
+        Dim lzForm As New Form_CreateWeltavelBaseline
+        lzForm.Show()
+        lzForm.txtBuildVersion_z.Text = "7"
+        Using lzDialogs As New Dialogs
+            lzForm.cmdCreateBaseline.PerformClick()
+            Assert.Equal("Finished", lzDialogs.Texts.Last)
+            Assert.DoesNotContain(lzDialogs.Texts, Function(t) t.StartsWith("Error") OrElse t.StartsWith("Oops") OrElse t.Contains("Exception"))
+        End Using
+        Dim lstrExpected() As String = Items(lzForm.lvwProgress).Select(Function(i) If(i.EndsWith("[x]"), i.Replace("[x]", "[ ] done"), i)).ToArray
+        Assert.Equal(lstrExpected, Items(lzForm.lvwProgress))
+        Assert.Equal(4, Items(lzForm.lvwProgress).Where(Function(i) i.EndsWith("[ ]")).Count)
+
+        Dim lstrLog As String = BaselineTests.Log(lzForm)
+        Assert.Contains("""ProductVersion"" = ""8:3.1.7""", File.ReadAllText("W:\weltavel-3kestrel\Weltavel" & BaselineTests.VDProjFiles(0)))
+        Assert.Matches("Creating Task[\s\S]*Task (\d+) created[\s\S]*Checkin Task[\s\S]*Task '\1' checked in", lstrLog)
+        Assert.Matches("Reconfigure 3int[\s\S]*Reconfigure complete for Weltavel-3int", lstrLog)
+        Assert.Matches("Nant-weltavel_all.build[\s\S]*BUILD SUCCEEDED", lstrLog)
+        Assert.Matches("Orca[\s\S]*Orca opened w:\\Weltavel-3int", lstrLog)
+        Assert.Contains("Baseline creation complete.  100% complete.", lstrLog)
+        Assert.Contains("Work area snapshot update: 100% complete", lstrLog)
+        Assert.Contains("Weltavel_Backend-3.1Build7", Synergy("project /g /p Weltavel_Backend-3.1Build7"))
+        Assert.True(File.Exists("P:\WorkAreas\propel\weltavel-3.1Build7/Weltavel_Backend/weltavel common.dll"))
+        Assert.Equal(lstrInt & "\weltavel_backend\weltavel exits\bin\weltavel exits.pdb", File.ReadAllText("P:\WorkAreas\propel\_DSL\Weltavel Installations\3.1Build7\Exits Vanilla 3.1Build7\weltavel exits.pdb").Insert(0, lstrInt))
+        Assert.Equal("plugin", File.ReadAllText("E:\ZalvaRen\Databases\ZalvaRenUDMSCopy\PluginsMasterDir\weltavel plugins IT Dev.dll"))
+        Assert.True(File.Exists("P:\WorkAreas\propel\_DSL\Weltavel Installations\3.1Build7\AdminSystem\ZalvaRenUtilities.dll"))
+        Assert.False(File.Exists(lstrUATMsi))
+        Assert.Contains(mzRun.Opened, Function(p) File.Exists(p) AndAlso File.ReadAllText(p).Contains("Compare Projects Weltavel-3kestrel Weltavel-3uat"))
+    End Sub
+
+    <Fact>
+    Public Sub StopItemAndEmptyBuildNumberStopTheRun()
+        Dim lzForm As New Form_CreateWeltavelBaseline
+        lzForm.Show()
+        Using lzDialogs As New Dialogs
+            lzForm.cmdCreateBaseline.PerformClick()
+            Assert.Equal({"Build version has not been set"}, lzDialogs.Texts)
+        End Using
+        lzForm.txtBuildVersion_z.Text = "8"
+        Using lzDialogs As New Dialogs(Function(s)
+                                           lzForm.lvwProgress.Items(0).Checked = True
+                                           Return DialogResult.OK
+                                       End Function)
+            lzForm.cmdCreateBaseline.PerformClick()
+            Assert.Equal(5, lzDialogs.Texts.Count)
+            Assert.Equal("Finished", lzDialogs.Texts.Last)
+        End Using
+        Assert.Equal({"Stop processing at the end of the next operation [x]", "Preliminary check questions [ ] done", "Update assembly Info [x]"}, Items(lzForm.lvwProgress).Take(3))
+    End Sub
+
+End Class
