@@ -494,9 +494,10 @@ Partial Public Class Form_InstallWeltavel
             sourceDir += Path.DirectorySeparatorChar
         End If
 
-        ' If the destDir does not end with a "\" , then append one.
-        If Not destDir.EndsWith(Path.DirectorySeparatorChar.ToString()) Then
-            destDir += Path.DirectorySeparatorChar
+        ' If the destDir does not end with a "\" , then append one. The destination is joined with
+        ' "\" like every other path of the install, so later steps find the copied files.
+        If Not destDir.EndsWith("\") Then
+            destDir += "\"
         End If
 
         ' If recursive then recurse.
@@ -509,7 +510,7 @@ Partial Public Class Form_InstallWeltavel
             For i = 0 To sourceFolders.GetUpperBound(0)
 
                 ' Obtain the folder name from the path.
-                index = sourceFolders(i).LastIndexOf("\")
+                index = sourceFolders(i).LastIndexOf(Path.DirectorySeparatorChar)
                 folderName = sourceFolders(i).Substring(index + 1, sourceFolders(i).Length - (index + 1))
 
                 ' Create the folder.
@@ -529,7 +530,7 @@ Partial Public Class Form_InstallWeltavel
         For i = 0 To sourceFiles.GetUpperBound(0)
 
             ' Obtain filename from path.
-            index = sourceFiles(i).LastIndexOf("\")
+            index = sourceFiles(i).LastIndexOf(Path.DirectorySeparatorChar)
             fileName = sourceFiles(i).Substring(index + 1, sourceFiles(i).Length - (index + 1))
 
             ' Copy file.

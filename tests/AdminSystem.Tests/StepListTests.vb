@@ -91,3 +91,52 @@ Public Class StepListTests
     End Sub
 
 End Class
+
+<Collection("Program")>
+Public Class InstallTests
+    Implements IDisposable
+
+    Private ReadOnly mzRun As RunFolder
+
+    Public Sub New(ByVal rzRun As RunFolder)
+        mzRun = rzRun
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RunFolder.CloseForms()
+    End Sub
+
+    <Fact>
+    Public Sub InstallOnOakwoodCopiesPublishesOpensAndRefreshes()
+        Dim lstrUpload As String = "P:\WorkAreas\propel\_DSL\Weltavel Installations\3.0Build36"
+        For Each lstrFile As String In {"Weltavel GUI Client Setup.msi", "Weltavel Eval Setup.msi", "Weltavel Server Utils Setup.msi", "Weltavel Service Setup.msi", "Plugins ITDEV 3.0Build36/weltavel plugins IT Dev.dll"}
+            RunFolder.Lay(lstrUpload & "/" & lstrFile, lstrFile)
+        Next
+        For Each lstrDatabase As String In {"ZalvaRenUDMS", "OneERP"}
+            RunFolder.Lay("D:\Weltavel\Databases\" & lstrDatabase & "/" & lstrDatabase & ".mdb", "data")
+            RunFolder.Lay("D:\Weltavel\Databases\" & lstrDatabase & "/Item Library/item1.xml", "item")
+        Next
+        Dim lzMenu As Form_MainMenu = Form_MainMenu.Display()
+        lzMenu.cmdInstallOakwood.PerformClick()
+        Dim lzForm As Form_InstallWeltavel = Application.OpenForms.OfType(Of Form_InstallWeltavel).Last
+        lzForm.lvwProgress.Items(4).Checked = False
+        lzForm.lvwProgress.Items(8).Checked = False
+        Using lzDialogs As New Dialogs(Function(s) If(s.StartsWith("Would you prefer"), DialogResult.No, DialogResult.OK))
+            lzForm.cmdGo.PerformClick()
+            Assert.DoesNotContain(lzDialogs.Texts, Function(t) t.Contains("Exception"))
+            Assert.StartsWith("(On Thruster) Copy the install dir ", lzDialogs.Texts.Last)
+        End Using
+        Dim lstrInstall As String = "d:\Weltavel Installations\3.0Build36"
+        Assert.Equal("Weltavel Eval Setup.msi", File.ReadAllText("d:\Weltavel Installations\WeltavelDownloadDirectory\Eval3036.msi"))
+        Assert.True(File.Exists("d:\Weltavel Installations\WeltavelDownloadDirectory\Client3036.msi"))
+        Assert.True(File.Exists("d:\Weltavel Installations\WeltavelDownloadDirectory\Utils3036.msi"))
+        Dim lstrOpened As String = String.Join(vbLf, mzRun.Opened)
+        Assert.Contains(lstrInstall & "\Weltavel Server Utils Setup.msi" & vbLf & lstrInstall & "\Weltavel Service Setup.msi" & vbLf & lstrInstall & "\Weltavel GUI Client Setup.msi", lstrOpened)
+        Assert.Equal("Plugins ITDEV 3.0Build36/weltavel plugins IT Dev.dll", File.ReadAllText("P:\ZalvaRen\Weltavel Databases\ZalvaRenUDMSCOPY\PluginsMasterDir\weltavel plugins IT Dev.dll"))
+        Assert.Equal("item", File.ReadAllText("D:\Weltavel\Databases\OneERPTest\Item Library\item1.xml"))
+        Assert.Equal("data", File.ReadAllText("D:\Weltavel\Databases\ZalvaRenUDMSTest1\ZalvaRenUDMS.mdb"))
+        Assert.EndsWith("_WeltavelInstall_LogFile.txt", mzRun.Opened.Last)
+        Assert.Equal(New Boolean() {False, False, False, False, False, False, False, False, False}, lzForm.lvwProgress.Items.Cast(Of ListViewItem).Select(Function(i) i.Checked))
+    End Sub
+
+End Class
