@@ -1,21 +1,15 @@
 <Collection("Program")>
 Public Class BaselineTests
-    Implements IDisposable
-
-    Private ReadOnly mzRun As RunFolder
+    Inherits ProgramTest
     Private ReadOnly mzForm As New Form_CreateWeltavelBaseline
 
     Public Shared ReadOnly VDProjFiles As String() = {"\weltavel_installer\weltavel gui client setup\weltavel gui client setup.vdproj", "\weltavel_installer\weltavel eval setup\weltavel eval setup.vdproj", "\weltavel_services\weltavel service setup\weltavel service setup.vdproj", "\weltavel_server_utils\weltavel server utils setup\weltavel server utils setup.vdproj"}
     Public Shared ReadOnly AssemblyInfoFolders As String() = {"weltavel_gui_client\weltavel gui", "weltavel_gui_client\weltavel controls", "weltavel_gui_client\ZalvaRenGUIUtilities", "weltavel_backend\weltavel common", "weltavel_backend\weltavel exits", "weltavel_backend\weltavel server", "weltavel_backend\weltavel server interface", "weltavel_backend\weltavel ui", "weltavel_backend\ZalvaRenUtilities", "weltavel_installer\weltavel custom installer", "weltavel_server_utils\weltavel server utils", "weltavel_services\weltavel server service", "weltavel_services\weltavel query server service", "weltavel_services\weltavel index server service"}
 
     Public Sub New(ByVal rzRun As RunFolder)
-        mzRun = rzRun
+        MyBase.New(rzRun)
         mzForm.Show()
         mzForm.txtBuildVersion_z.Text = "7"
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        RunFolder.CloseForms()
     End Sub
 
     ''' <summary>Lays out the four setup projects and fourteen AssemblyInfo.vb files of a work area.</summary>

@@ -120,3 +120,21 @@ Public Class Dialogs
         mzTimer.Dispose()
     End Sub
 End Class
+
+''' <summary>
+''' Base of the tests that use the program's screens in the shared run folder; every form still
+''' open is closed after each test.
+''' </summary>
+Public MustInherit Class ProgramTest
+    Implements IDisposable
+
+    Protected ReadOnly mzRun As RunFolder
+
+    Protected Sub New(ByVal rzRun As RunFolder)
+        mzRun = rzRun
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RunFolder.CloseForms()
+    End Sub
+End Class

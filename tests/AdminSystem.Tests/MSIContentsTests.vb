@@ -1,8 +1,6 @@
 <Collection("Program")>
 Public Class MSIContentsTests
-    Implements IDisposable
-
-    Private ReadOnly mzRun As RunFolder
+    Inherits ProgramTest
     Private Const mcstrFolder As String = "W:\setups\release"
     Private Const mcstrName As String = "weltavel Eval Setup.msi"
 
@@ -12,7 +10,7 @@ Public Class MSIContentsTests
     ''' chosen file of the folder W:\setups\release.
     ''' </summary>
     Public Sub New(ByVal rzRun As RunFolder)
-        mzRun = rzRun
+        MyBase.New(rzRun)
         Dim lstrBuild As String = Path.Combine(rzRun.Folder, "msibuild")
         Directory.CreateDirectory(lstrBuild)
         File.WriteAllText(Path.Combine(lstrBuild, "weltavel gui.exe"), "gui program")
@@ -25,10 +23,6 @@ Public Class MSIContentsTests
         RunFolder.Run("msibuild", """" & lstrMsi & """ -q ""UPDATE `File` SET `FileName`='README.TXT|readme.txt' WHERE `File`='Readme'""")
         Directory.CreateDirectory(mcstrFolder)
         File.Copy(lstrMsi, mcstrFolder & "\" & mcstrName, True)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        RunFolder.CloseForms()
     End Sub
 
     Private Shared Function Grid() As Form_Grid

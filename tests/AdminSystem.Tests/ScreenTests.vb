@@ -1,15 +1,9 @@
 <Collection("Program")>
 Public Class ScreenTests
-    Implements IDisposable
-
-    Private ReadOnly mzRun As RunFolder
+    Inherits ProgramTest
 
     Public Sub New(ByVal rzRun As RunFolder)
-        mzRun = rzRun
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        RunFolder.CloseForms()
+        MyBase.New(rzRun)
     End Sub
 
     Private Function LastReport() As String

@@ -1,15 +1,9 @@
 <Collection("Program")>
 Public Class StepListTests
-    Implements IDisposable
-
-    Private ReadOnly mzRun As RunFolder
+    Inherits ProgramTest
 
     Public Sub New(ByVal rzRun As RunFolder)
-        mzRun = rzRun
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        RunFolder.CloseForms()
+        MyBase.New(rzRun)
     End Sub
 
     Private Shared Function Items(ByVal rzList As ListView) As String()
@@ -94,16 +88,10 @@ End Class
 
 <Collection("Program")>
 Public Class InstallTests
-    Implements IDisposable
-
-    Private ReadOnly mzRun As RunFolder
+    Inherits ProgramTest
 
     Public Sub New(ByVal rzRun As RunFolder)
-        mzRun = rzRun
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        RunFolder.CloseForms()
+        MyBase.New(rzRun)
     End Sub
 
     <Fact>

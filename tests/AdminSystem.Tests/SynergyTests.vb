@@ -2,16 +2,10 @@ Imports System.Text.RegularExpressions
 
 <Collection("Program")>
 Public Class SynergyTests
-    Implements IDisposable
-
-    Private ReadOnly mzRun As RunFolder
+    Inherits ProgramTest
 
     Public Sub New(ByVal rzRun As RunFolder)
-        mzRun = rzRun
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        RunFolder.CloseForms()
+        MyBase.New(rzRun)
     End Sub
 
     <Fact>
