@@ -94,12 +94,6 @@ Public Class Dialogs
         mzTimer.Start()
     End Sub
 
-    Public ReadOnly Property All() As String
-        Get
-            Return String.Join(vbLf & "----" & vbLf, Texts)
-        End Get
-    End Property
-
     Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs) Handles mzTimer.Tick
         For Each lzForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso Not mzAnswered.Contains(f)).ToList
             Dim lzField = lzForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
