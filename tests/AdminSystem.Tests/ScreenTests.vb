@@ -28,6 +28,18 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub ServicesStopAndStartShowTheStatusBeforeAndAfter()
+        Dim lzStatuses As Func(Of String, String) = Function(s) "Status of Services.." & vbCrLf & "Weltavel Server = " & s & vbCrLf & "Weltavel Query Server = " & s & vbCrLf & "Weltavel Index Server = " & s & vbCrLf
+        Global.AdminSystem.AdminSystem.gzSC_WeltavelServices = New ServiceController_Weltavel
+        Dim lzMenu As Form_MainMenu = Form_MainMenu.Display()
+        Using lzDialogs As New Dialogs
+            lzMenu.cmdServices_Stop.PerformClick()
+            lzMenu.cmdServices_Start.PerformClick()
+            Assert.Equal({lzStatuses("Running"), lzStatuses("Stopped"), lzStatuses("Stopped"), lzStatuses("Running")}, lzDialogs.Texts)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MailSendsTheTestMailAsHtml()
         Dim lzMenu As Form_MainMenu = Form_MainMenu.Display()
         Using lzDialogs As New Dialogs

@@ -107,11 +107,10 @@ Public Class InstallTests
         Dim lzMenu As Form_MainMenu = Form_MainMenu.Display()
         lzMenu.cmdInstallOakwood.PerformClick()
         Dim lzForm As Form_InstallWeltavel = Application.OpenForms.OfType(Of Form_InstallWeltavel).Last
-        lzForm.lvwProgress.Items(4).Checked = False
-        lzForm.lvwProgress.Items(8).Checked = False
         Using lzDialogs As New Dialogs(Function(s) If(s.StartsWith("Would you prefer"), DialogResult.No, DialogResult.OK))
             lzForm.cmdGo.PerformClick()
             Assert.DoesNotContain(lzDialogs.Texts, Function(t) t.Contains("Exception"))
+            Assert.Equal({False, True, True, False}, lzDialogs.Texts.Where(Function(t) t.StartsWith("Status of Services")).Select(Function(t) t.Contains("= Stopped")))
             Assert.StartsWith("(On Thruster) Copy the install dir ", lzDialogs.Texts.Last)
         End Using
         Dim lstrInstall As String = "d:\Weltavel Installations\3.0Build36"
