@@ -18,9 +18,9 @@ Public Class Form_CompareLists
     ''' </summary>
     Private Sub cmdCompare_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCompare.Click
         Dim List1() As String
-        FileOperations.String_To_Array(txtList1.Text, vbCrLf, List1)
+        FileOperations.String_To_Array(Replace(txtList1.Text, vbCrLf, vbLf), vbLf, List1)
         Dim List2() As String
-        FileOperations.String_To_Array(txtList2.Text, vbCrLf, List2)
+        FileOperations.String_To_Array(Replace(txtList2.Text, vbCrLf, vbLf), vbLf, List2)
         Dim sList1 As New Strings(List1)
         Dim sList2 As New Strings(List2)
         Dim added As New Strings
@@ -56,7 +56,7 @@ Public Class Form_CompareLists
     End Sub
     Private Sub cmdRemoveDuplicates_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRemoveDuplicates.Click
         Dim List1() As String
-        FileOperations.String_To_Array(txtList1.Text, vbCrLf, List1)
+        FileOperations.String_To_Array(Replace(txtList1.Text, vbCrLf, vbLf), vbLf, List1)
         Dim sList1 As New Strings
         sList1.AddIfNotPresent(List1)
         sList1.Sort()
@@ -91,9 +91,9 @@ Public Class Form_CompareLists
     End Sub
 
     Private Sub cmdListToCSV_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdListToCSV.Click
-        ' VB Split matches only the full CRLF pair, so a bare LF stays inside an item, and empty
-        ' text gives one empty item.
-        Dim ar1 As String() = Split(CType(txtList1.Text, String), vbCrLf)
+        ' Lines end in CRLF, or in a bare LF where the text was typed under Mono or came from a
+        ' Linux file, so CRLF is made LF before the split. Empty text gives one empty item.
+        Dim ar1 As String() = Split(Replace(txtList1.Text, vbCrLf, vbLf), vbLf)
         Dim sList1 As Strings
         Dim sCSV1 As Strings
         sList1 = New Strings(ar1)
@@ -114,7 +114,7 @@ Public Class Form_CompareLists
         txtList2.Text = sTemp
     End Sub
     Private Sub cmdSort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSort.Click
-        Dim ar1 As String() = Split(CType(txtList1.Text, String), vbCrLf)
+        Dim ar1 As String() = Split(Replace(txtList1.Text, vbCrLf, vbLf), vbLf)
         Dim zzList1 As New Strings
         ' This is the same load and sort as the unique-entries report, but the result replaces the
         ' box text instead of going to a file.
@@ -123,7 +123,7 @@ Public Class Form_CompareLists
         txtList1.Text = zzList1.ToStringCRLF
     End Sub
     Private Sub btnTrim1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTrim1.Click
-        Dim ar1 As String() = Split(CType(txtList1.Text, String), vbCrLf)
+        Dim ar1 As String() = Split(Replace(txtList1.Text, vbCrLf, vbLf), vbLf)
         Dim zzList1 As New Strings
         zzList1.AddIfNotPresent(ar1)
         ' This calls the form's own Trim below, because the class member hides the VB string

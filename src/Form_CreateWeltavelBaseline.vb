@@ -79,7 +79,7 @@ Public Class Form_CreateWeltavelBaseline
         Dim strTempSubDirectoryName As String = "Admin System\CreateBaseline-" & Now.ToString("yyyy-MM-dd HH-mm-ss")
         Dim strTempDir As String = ZalvaRen.Utilities.FileOperations.CreateTempSubDirectory(strTempSubDirectoryName)
         mstrLogFileDir = strTempDir
-        mstrLogFilePathName = mstrLogFileDir & "\" & mcstrLogFile
+        mstrLogFilePathName = System.IO.Path.Combine(mstrLogFileDir, mcstrLogFile)
         ' Weltavel Working Project
         Me.txtNantDirectory.Text = "W:\weltavel-X.Y.Z\weltavel"
 
@@ -972,7 +972,7 @@ Public Class Form_CreateWeltavelBaseline
         If rstrTitle_FileNamePrefix <> "" Then
             ' To save the ouput of the runprocess just save the output straightout
             ZalvaRen.Utilities.FileOperations.String_To_File(rstrText, _
-                                                     mstrLogFileDir & "\" & _
+                                                     mstrLogFileDir & System.IO.Path.DirectorySeparatorChar & _
                                                      rstrTitle_FileNamePrefix & _
                                                      "-" & Format(Now(), "yyyyMMdd HH-mm-ss") & ".txt", True)
         End If

@@ -55,7 +55,7 @@ Partial Public Class Form_InstallWeltavel
         ' The timestamp goes down to seconds, so each initialised form gets its own log folder.
         Dim strTempSubdirectoryPath As String = "Admin System\CreateBaseline-" + Now.ToString("yyyy-MM-dd HH-mm-ss")
         mstrLogFileDir = FileOperations.CreateTempSubDirectory(strTempSubdirectoryPath)
-        mstrLogFilePathName = mstrLogFileDir & "\" & mcstrLogFile
+        mstrLogFilePathName = Path.Combine(mstrLogFileDir, mcstrLogFile)
 
         ' Any server not matched below leaves its paths Nothing.
         If reInstallServer = eInstallServer.Oakwood Then
@@ -386,7 +386,7 @@ Partial Public Class Form_InstallWeltavel
 
     Private Sub AppendTextToLogfile(ByVal rstrText As String, ByVal rstrTitle_FileNamePrefix As String)
         'Write text to a text file prefixed by the text in "rstrTitle_FileNamePrefix"
-        FileOperations.String_To_File(rstrText, mstrLogFileDir & "\" & rstrTitle_FileNamePrefix & "-" & Format(Now, "yyyyMMdd HH-mm-ss") & ".txt", True)
+        FileOperations.String_To_File(rstrText, mstrLogFileDir & Path.DirectorySeparatorChar & rstrTitle_FileNamePrefix & "-" & Format(Now, "yyyyMMdd HH-mm-ss") & ".txt", True)
 
         'And also append it to the log file
         AppendTextToLogfile(rstrTitle_FileNamePrefix & vbCrLf & rstrText)
@@ -398,6 +398,7 @@ Partial Public Class Form_InstallWeltavel
 
     Private Sub UpdateProgress(ByVal rstrWhereWeUpTo As String)
         txtProgress.Text += vbCrLf & Format(Now, "HH:mm:ss") & vbTab & rstrWhereWeUpTo
+        AppendTextToLogfile(rstrWhereWeUpTo)
 
         txtProgress.SelectionStart = txtProgress.Text.Length
         txtProgress.ScrollToCaret()

@@ -121,8 +121,9 @@ Public Class Form_MSIContents
         Cursor.Current = Cursors.WaitCursor
         lobjRunProcess = New RunProcess()
 
-        ' Shows the file actually read, whether it came from the combo or from a full path.
-        cboMSIFile.Text = System.IO.Path.GetFileName(rstrMSIFile)
+        ' Shows the file actually read, whether it came from the combo or from a full path. "\"
+        ' becomes "/", which separates on both platforms, so the name is found under Mono too.
+        cboMSIFile.Text = System.IO.Path.GetFileName(rstrMSIFile.Replace("\", "/"))
 
         'the output of this process goes to a grid
         lobjRunProcess.StartProcess(mcstrMSIConsole, """" & rstrMSIFile & """ " & "File")

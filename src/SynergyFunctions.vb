@@ -447,8 +447,9 @@ Friend Class SynergyFunctions
             mstrOutput = ""
 
             ' Runs before every command sent through this method, so the reconfigure and reconcile
-            ' methods run it twice.
+            ' methods run it twice. It sets the command too, so the one sent here is set again.
             CcmMessageView()
+            mstrCmd = rstrCmd
 
             Dim lzProcess As New System.Diagnostics.Process
 

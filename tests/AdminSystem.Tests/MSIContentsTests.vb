@@ -6,8 +6,8 @@ Public Class MSIContentsTests
 
     ''' <summary>
     ''' Builds the MSI from data/weltavel.wxs with wixl, then gives two files the short names and
-    ''' versions that a Windows build writes and wixl leaves out. The same MSI is laid out as the
-    ''' chosen file of the folder W:\setups\release.
+    ''' versions that a Windows build writes and wixl leaves out; readme.txt keeps its one name.
+    ''' The same MSI is laid out as the chosen file of the folder W:\setups\release.
     ''' </summary>
     Public Sub New(ByVal rzRun As RunFolder)
         MyBase.New(rzRun)
@@ -20,7 +20,6 @@ Public Class MSIContentsTests
         RunFolder.Run("bash", "-c ""cd msibuild && wixl -o '" & mcstrName & "' '" & Path.Combine(RunFolder.Repo, "tests", "AdminSystem.Tests", "data", "weltavel.wxs") & "'""")
         RunFolder.Run("msibuild", """" & lstrMsi & """ -q ""UPDATE `File` SET `FileName`='WELTAV~1.EXE|weltavel gui.exe', `Version`='3.1.7.0' WHERE `File`='Gui'""")
         RunFolder.Run("msibuild", """" & lstrMsi & """ -q ""UPDATE `File` SET `FileName`='WELTAV~2.DLL|weltavel common.dll', `Version`='3.1.7.2' WHERE `File`='Common'""")
-        RunFolder.Run("msibuild", """" & lstrMsi & """ -q ""UPDATE `File` SET `FileName`='README.TXT|readme.txt' WHERE `File`='Readme'""")
         Directory.CreateDirectory(mcstrFolder)
         File.Copy(lstrMsi, mcstrFolder & "\" & mcstrName, True)
     End Sub
@@ -55,6 +54,9 @@ Public Class MSIContentsTests
         lzForm.cmdGo.PerformClick()
         Assert.Equal("MSI Contents of " & mcstrFolder & "\" & mcstrName, Grid.Text)
         Assert.Equal(3, Rows(Grid).Length)
+        Grid.Close()
+        lzForm.cmdGo.PerformClick()
+        Assert.Equal("MSI Contents of " & mcstrFolder & "\" & mcstrName, Grid.Text)
 
         Using lzDialogs As New Dialogs
             lzForm.txtMSIPath.Text = "W:\no such folder"

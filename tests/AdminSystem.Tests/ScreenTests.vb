@@ -57,7 +57,7 @@ Public Class ScreenTests
         Dim lzForm As New Form_CompareLists
         lzForm.Show()
         lzForm.txtList1.Text = "b" & vbCrLf & "a" & vbCrLf & "c"
-        lzForm.txtList2.Text = "d" & vbCrLf & "c" & vbCrLf & "a"
+        lzForm.txtList2.Text = "d" & vbLf & "c" & vbLf & "a"
         lzForm.cmdCompare.PerformClick()
         Assert.Matches("1 Items Added\s+_+\s+d\s+_+\s+1 Items Removed\s+_+\s+b\s+_+\s+2 Items Matched\s+_+\s+a\r\nc", LastReport)
         Assert.StartsWith("Comparison ", Path.GetFileName(mzRun.Opened.Last))
@@ -67,7 +67,7 @@ Public Class ScreenTests
     Public Sub FindUniqueValuesReportsSortedEntries()
         Dim lzForm As New Form_CompareLists
         lzForm.Show()
-        lzForm.txtList1.Text = "b" & vbCrLf & "a" & vbCrLf & "b"
+        lzForm.txtList1.Text = "b" & vbLf & "a" & vbLf & "b"
         lzForm.cmdRemoveDuplicates.PerformClick()
         Assert.Matches("Unique Entries in the List\r\n_+\r\n\r\na\r\nb\r\n", LastReport)
     End Sub
@@ -79,9 +79,10 @@ Public Class ScreenTests
         lzForm.txtList1.Text = "x, y,,z"
         lzForm.cmsCSVToList.PerformClick()
         Assert.Equal("x" & vbCrLf & " y" & vbCrLf & "z", lzForm.txtList1.Text)
+        lzForm.txtList1.Text = lzForm.txtList1.Text.Replace(vbCrLf, vbLf)
         lzForm.cmdListToCSV.PerformClick()
         Assert.Equal("x,y,z", lzForm.txtList1.Text)
-        lzForm.txtList1.Text = "b " & vbCrLf & "a" & vbCrLf & "b "
+        lzForm.txtList1.Text = "b " & vbLf & "a" & vbLf & "b "
         lzForm.cmdSort.PerformClick()
         Assert.Equal("a" & vbCrLf & "b ", lzForm.txtList1.Text)
         lzForm.btnTrim1.PerformClick()

@@ -50,6 +50,9 @@ Public Class StepListTests
         Dim lstrLog As String = BaselineTests.Log(lzForm)
         Assert.Contains("""ProductVersion"" = ""8:3.1.7""", File.ReadAllText("W:\weltavel-3kestrel\Weltavel" & BaselineTests.VDProjFiles(0)))
         Assert.Matches("Creating Task[\s\S]*Task (\d+) created[\s\S]*Checkin Task[\s\S]*Task '\1' checked in", lstrLog)
+        Dim lstrTask As String = Text.RegularExpressions.Regex.Match(lstrLog, "Task (\d+) created").Groups(1).Value
+        lzForm.cmdOpenLogDir.PerformClick()
+        Assert.StartsWith("Executing command : task /checkin task" & lstrTask & "-1:task:probtrac", File.ReadAllText(Directory.GetFiles(mzRun.Opened.Last, "Checkin Task-*.txt").Single))
         Assert.Matches("Reconfigure 3int[\s\S]*Reconfigure complete for Weltavel-3int", lstrLog)
         Assert.Matches("Nant-weltavel_all.build[\s\S]*BUILD SUCCEEDED", lstrLog)
         Assert.Matches("Orca[\s\S]*Orca opened w:\\Weltavel-3int", lstrLog)
@@ -123,6 +126,8 @@ Public Class InstallTests
         Assert.Equal("item", File.ReadAllText("D:\Weltavel\Databases\OneERPTest\Item Library\item1.xml"))
         Assert.Equal("data", File.ReadAllText("D:\Weltavel\Databases\ZalvaRenUDMSTest1\ZalvaRenUDMS.mdb"))
         Assert.EndsWith("_WeltavelInstall_LogFile.txt", mzRun.Opened.Last)
+        lzForm.cmdOpenLogDir.PerformClick()
+        Assert.Matches("Stopping the Services[\s\S]*Test Databases Refreshed[\s\S]*All services started[\s\S]*Complete", File.ReadAllText(Path.Combine(mzRun.Opened.Last, "_WeltavelInstall_LogFile.txt")))
         Assert.Equal(New Boolean() {False, False, False, False, False, False, False, False, False}, lzForm.lvwProgress.Items.Cast(Of ListViewItem).Select(Function(i) i.Checked))
     End Sub
 
