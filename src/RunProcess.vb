@@ -283,7 +283,16 @@ Public Class RunProcess
     ' Sub to start the process executing in its own thread
 
     Private Sub LaunchThreadHandler()
-        _p.Start()
+        Try
+            _p.Start()
+        Catch
+            ' A file that cannot be started leaves no process: ExitCode gives -1, the readers stop
+            ' and the run is reported complete.
+            _p = Nothing
+            _blnProcessLaunched = True
+            RaiseEvent ExecutionComplete(False)
+            Exit Sub
+        End Try
         ' Set only after Start returns. Until then the reader threads only sleep, because the
         ' redirected streams do not exist before Start.
         _blnProcessLaunched = True
@@ -294,17 +303,17 @@ Public Class RunProcess
 
     ' Thread proc to handle output from the process
     '   If data is available, then EndOfStream will be false and no Wait will occur
-    '   When we run out of data, EndOfStream will be true, then we do a wait to defer 
-    '   to the process.  When the process gives up some more, we grab it.
+    '   Otherwise ReadLine waits for the process to give up some more, and we grab it.
+    '   At the end of the stream the loop ends.
 
     Private Sub OutputThreadHandler()
 
-        ' Everybody comes together, in a beautiful infinite loop in which we figure out
+        ' Everybody comes together, in a loop in which we figure out
         '   we've ran out of time, out of data or whatever
 
         Do
-            ' Polls every 20 ms until launch. ReadLine returns Nothing at end of stream, and the
-            ' loop has no exit for that case; it ends on cancel or when CloseThreads aborts it.
+            ' Polls every 20 ms until launch. ReadLine returns Nothing at end of stream, which ends
+            ' the loop; cancel or CloseThreads end it sooner.
             If _blnProcessLaunched Then
                 ' Quick exit if process disappeared on us.
                 If _p Is Nothing Then Exit Do
@@ -322,7 +331,7 @@ Public Class RunProcess
                     ' Forms controls must marshal to the UI thread.
                     RaiseEvent OutputLine(strLine)
                 Else
-                    Threading.Thread.Sleep(0)
+                    Exit Do
                 End If
             Else
                 Threading.Thread.Sleep(20)
@@ -333,12 +342,12 @@ Public Class RunProcess
 
     ' Thread proc to handle error output from the process
     '   If data is available, then EndOfStream will be false and no Wait will occur
-    '   When we run out of data, EndOfStream will be true, then we do a wait to defer 
-    '   to the process.  When the process gives up some more, we grab it.
+    '   Otherwise ReadLine waits for the process to give up some more, and we grab it.
+    '   At the end of the stream the loop ends.
 
     Private Sub ErrorThreadHandler()
 
-        ' Everybody comes together, in a beautiful infinite loop in which we figure out
+        ' Everybody comes together, in a loop in which we figure out
         '   we've ran out of time, out of data or whatever
 
         Do
@@ -356,7 +365,7 @@ Public Class RunProcess
                     _ErrorBuilder.Append(strLine)
                     _ErrorBuilder.Append(vbCrLf)
                 Else
-                    Threading.Thread.Sleep(0)
+                    Exit Do
                 End If
             Else
                 Threading.Thread.Sleep(20)
@@ -372,6 +381,8 @@ Public Class RunProcess
         ' Each call replaces _p and, below, the output and error builders, so results of an
         ' earlier run are lost.
         _p = New Process
+        ' The readers wait for this run's launch, not an earlier one's.
+        _blnProcessLaunched = False
 
         ' Sets this property so that we'll generate 1 console window and redirect
         '   both its standard input and standard output to this process
@@ -465,8 +476,13 @@ Public Class RunProcess
             Windows.Forms.Application.DoEvents()
         End While
 
-        ' The readers are stopped before ExecutionComplete is raised, so Output and Error stop
-        ' growing before handlers read them.
+        ' Once the process has exited, the readers first take the rest of its output, up to the end
+        ' of each stream. They are stopped before ExecutionComplete is raised, so Output and Error
+        ' stop growing before handlers read them.
+        If ProcessHasExited() Then
+            If Not _OutputThread Is Nothing Then _OutputThread.Join()
+            If Not _ErrorThread Is Nothing Then _ErrorThread.Join()
+        End If
         CloseThreads()
 
         ' We're exiting because we've runout of time, kill the process and 
@@ -474,7 +490,7 @@ Public Class RunProcess
         If lintWaitMs >= _intMaxWaitMs Or _blnCancelRequested Then
             ' Timeout and cancel are handled the same way: the process is killed and TimedOut is
             ' reported as True.
-            _p.Kill()
+            If Not ProcessHasExited() Then _p.Kill()
             ' Raised on whichever thread waited: the caller's thread in synchronous mode, the
             ' launch thread otherwise.
             RaiseEvent ExecutionComplete(True)

@@ -40,6 +40,29 @@ Public Class UtilitiesTests
     End Sub
 
     <Fact>
+    Public Sub RunProcessKeepsTheOutputLeftWhenTheProcessEnds()
+        Dim lzRun As New RunProcess
+        AddHandler lzRun.OutputLine, Sub(l) Threading.Thread.Sleep(5)
+        lzRun.StartProcess("seq", "100")
+        Assert.Equal(100, lzRun.Output.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Length)
+    End Sub
+
+    <Fact>
+    Public Sub RunProcessInItsOwnThreadRunsAgainAndReportsAFileThatCannotStart()
+        Dim lzRun As New RunProcess With {.UseNewThread = True}
+        Dim lzDone As New Threading.AutoResetEvent(False)
+        AddHandler lzRun.ExecutionComplete, Sub(t) lzDone.Set()
+        For Each lstrWord As String In {"one", "two"}
+            lzRun.StartProcess("echo", lstrWord)
+            Assert.True(lzDone.WaitOne(10000))
+            Assert.Equal(lstrWord & vbCrLf, lzRun.Output)
+        Next
+        lzRun.StartProcess("no such program")
+        Assert.True(lzDone.WaitOne(10000))
+        Assert.Equal(-1, lzRun.ExitCode)
+    End Sub
+
+    <Fact>
     Public Sub AssemblyInfoSetVersionChangesOnlyTheVersion()
         Dim lstrFile As String = Path.GetTempFileName
         File.WriteAllText(lstrFile, "<Assembly: AssemblyTitle(""Weltavel"")>" & vbCrLf & "<Assembly: AssemblyVersion(""1.0.*"")>" & vbCrLf & "<Assembly: AssemblyFileVersion(""1.0.0.0"")>" & vbCrLf)
