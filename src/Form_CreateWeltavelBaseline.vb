@@ -99,6 +99,7 @@ Public Class Form_CreateWeltavelBaseline
         AddItemsToListview(gstr310Int_Reconfig, True)
         AddItemsToListview(gstr320Int_CompareProjects, True)
         AddItemsToListview(gstr330Int_Nant, True)
+        AddItemsToListview(gstr335Int_CheckMSIs, True)
         AddItemsToListview(gstr340Int_EditMSIWithORCA, True)
         AddItemsToListview(gstr350Int_Reconcile, True)
         AddItemsToListview(gstr355Int_CopyProductFilesToInstallDir, True)
@@ -496,7 +497,7 @@ Public Class Form_CreateWeltavelBaseline
 
             UpdateProgress("Creating the baseline in " & mstrSynergyVer_Int & "...")
 
-            intRC = m_ccm.CcmBaseline_Create(strVersion_xyz, strVersion_xyz, mstrSynergyRelease, " ", AdminSystemCommon.GetWeltavelSynergyProjects(), mstrSynergyVer_Int)
+            intRC = m_ccm.CcmBaseline_Create(strVersion_xyz, strVersion_xyz, mstrSynergyRelease, "Integration Testing", AdminSystemCommon.GetWeltavelSynergyProjects(), mstrSynergyVer_Int)
             AppendTextToLogfile(m_ccm.FormattedOutput, "Create Baseline " & strVersion_xyz)
             intRC = ErrorMessageOnFailure(intRC, m_ccm.Error, "Creating Baseline " & strVersion_xyz, m_ccm.FormattedOutput)
             If intRC > 0 Then Exit Sub
@@ -886,7 +887,7 @@ Public Class Form_CreateWeltavelBaseline
             Exit Function
         End If
 
-        UpdateAssemblyVersions_and_VDProjFiles(strBaseDirectory)
+        UpdateAssemblyVersions_and_VDProjFiles = UpdateAssemblyVersions_and_VDProjFiles(strBaseDirectory)
     End Function
 
     Private Function UpdateAssemblyVersions_and_VDProjFiles(ByVal rstrBaseDirectory As String) As Integer
@@ -953,6 +954,7 @@ Public Class Form_CreateWeltavelBaseline
         Dim strOutput As String
         intRC = AdminSystemCommon.SetVDProjVersion(rstrVDProgPath & "\" & rstrVDProjFile, rstrNewVersion, strOutput)
         AppendTextToLogfile(strOutput, "Updating Version for " & rstrVDProjFile)
+        SetVDProjVersionCaller = intRC
     End Function
 
     Private Sub AppendTextToLogfile(ByVal rstrText As String)
@@ -980,7 +982,13 @@ Public Class Form_CreateWeltavelBaseline
     End Sub
 
     Private Sub cmdCreateBaseline_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCreateBaseline.Click
-        CreateWeltavelBaseline()
+        ' Off while a run is in progress, so a click handled during the run cannot start another.
+        cmdCreateBaseline.Enabled = False
+        Try
+            CreateWeltavelBaseline()
+        Finally
+            cmdCreateBaseline.Enabled = True
+        End Try
     End Sub
 
     Private Sub cmdCompareWeltavel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCompareWeltavel.Click
@@ -993,8 +1001,8 @@ Public Class Form_CreateWeltavelBaseline
 
     Private Sub UpdateProgress(ByVal rstrWhereWeUpTo As String)
         ' DoEvents lets the form repaint and handle clicks between long steps, which is how
-        ' ticking the stop item mid-run takes effect. Button clicks are handled too, so Create
-        ' Baseline can be clicked again while a run is in progress.
+        ' ticking the stop item mid-run takes effect. Create Baseline itself stays disabled until
+        ' the run ends.
         Me.txtProgress.Text &= vbCrLf & Format(Now, "HH:mm:ss") & vbTab & rstrWhereWeUpTo
         Me.txtProgress.SelectionStart = Me.txtProgress.Text.Length
         Me.txtProgress.ScrollToCaret()

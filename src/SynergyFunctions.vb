@@ -153,6 +153,8 @@ Friend Class SynergyFunctions
         If MsgBox(lstrDisplay, MsgBoxStyle.OkCancel, "Delete Task") = MsgBoxResult.Ok Then
             mstrCmd = "delete " & CcmTask_FileSpec(rstrTaskNo)
             lzRunProcess.StartProcess(mcstrCCM, mstrCmd)
+            mstrOutput = lzRunProcess.Output
+            mstrError = lzRunProcess.Error
             ' Deletion counts as done only when the output contains "Delete -- complete", compared
             ' without regard to case.
             If InStr(1, lzRunProcess.Output, "Delete -- complete", CompareMethod.Text) = 0 Then
@@ -192,8 +194,8 @@ Friend Class SynergyFunctions
             lstrProjectVersions = lstrProjectVersions & " /p " & lstrProject & "-" & rstrVersion & " "
         Next
 
-        mstrCmd = "baseline /create " & rstrBaselineName & " /description " & _
-           rstrDesc & " /release " & rstrRelease & " /purpose  ""Integration Testing"" " & lstrProjectVersions
+        mstrCmd = "baseline /create " & rstrBaselineName & " /description """ & _
+           rstrDesc & """ /release " & rstrRelease & " /purpose """ & rstrPurpose & """ " & lstrProjectVersions
         ExecuteSynergyFunction(mstrCmd)
         ' The exact completion text must appear in the output, otherwise 8 is returned. The
         ' snapshot, reconfigure and reconcile methods below follow the same rule.
@@ -321,8 +323,8 @@ Friend Class SynergyFunctions
 
     End Function
 
-    Public Shared Sub CcmProjectVersion_Split(ByVal rstrProjectVersion As String, ByVal rstrProject As String, _
-                                              ByVal rstrVersion As String)
+    Public Shared Sub CcmProjectVersion_Split(ByVal rstrProjectVersion As String, ByRef rstrProject As String, _
+                                              ByRef rstrVersion As String)
 
         ZalvaRen.Utilities.StringFunctions.ParseVar(rstrProjectVersion, rstrProject, "-", rstrVersion)
 
@@ -451,25 +453,26 @@ Friend Class SynergyFunctions
             CcmMessageView()
             mstrCmd = rstrCmd
 
-            Dim lzProcess As New System.Diagnostics.Process
+            Using lzProcess As New System.Diagnostics.Process
 
-            lzProcess.StartInfo.FileName = mcstrCCM
-            lzProcess.StartInfo.UseShellExecute = False
-            lzProcess.StartInfo.Arguments = rstrCmd
-            lzProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-            lzProcess.StartInfo.RedirectStandardOutput = True
+                lzProcess.StartInfo.FileName = mcstrCCM
+                lzProcess.StartInfo.UseShellExecute = False
+                lzProcess.StartInfo.Arguments = rstrCmd
+                lzProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+                lzProcess.StartInfo.RedirectStandardOutput = True
 
-            lzProcess.Start()
-            ' Reading standard output to the end before WaitForExit keeps the child from blocking
-            ' on a full pipe buffer.
-            mstrOutput = lzProcess.StandardOutput.ReadToEnd
-            ' Standard error is not redirected, so Error stays empty after a run and callers judge
-            ' success from the Output text.
-            mstrError = ""
-            lzProcess.WaitForExit()
+                lzProcess.Start()
+                ' Reading standard output to the end before WaitForExit keeps the child from blocking
+                ' on a full pipe buffer.
+                mstrOutput = lzProcess.StandardOutput.ReadToEnd
+                ' Standard error is not redirected, so Error stays empty after a run and callers judge
+                ' success from the Output text.
+                mstrError = ""
+                lzProcess.WaitForExit()
 
-            System.Windows.Forms.Application.DoEvents()
-            Return lzProcess.ExitCode
+                System.Windows.Forms.Application.DoEvents()
+                Return lzProcess.ExitCode
+            End Using
 
         Catch lzEx As Exception
             mstrError = "Exception Executing Synergy Function : " & rstrCmd & vbCrLf & lzEx.ToString

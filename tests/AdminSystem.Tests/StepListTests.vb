@@ -85,6 +85,18 @@ Public Class StepListTests
             Assert.Equal("Finished", lzDialogs.Texts.Last)
         End Using
         Assert.Equal({"Stop processing at the end of the next operation [x]", "Preliminary check questions [ ] done", "Update assembly Info [x]"}, Items(lzForm.lvwProgress).Take(3))
+
+        ' 3heron has no setup projects laid out, so VersionVDProj fails and the run stops there.
+        Dim lzFailing As New Form_CreateWeltavelBaseline
+        lzFailing.Show()
+        lzFailing.txtBuildVersion_z.Text = "8"
+        lzFailing.txtWorkingProjectVersion.Text = "3heron"
+        Using lzDialogs As New Dialogs
+            lzFailing.cmdCreateBaseline.PerformClick()
+            Assert.Equal(4, lzDialogs.Texts.Count)
+        End Using
+        Assert.Equal("Update assembly Info [x]", Items(lzFailing.lvwProgress)(2))
+        Assert.Contains("VersionVDProj: cannot read", BaselineTests.Log(lzFailing))
     End Sub
 
 End Class

@@ -72,6 +72,27 @@ Public Class SynergyTests
         Assert.Contains("Task '999' does not exist.", File.ReadAllText(mzRun.Opened.Last))
         lzSynergy.CcmRole_Get(lstrRoleAfter)
         Assert.Equal(lstrRole, lstrRoleAfter)
+
+        ' Deleted elsewhere while the box is open: the failed delete's own output is written out.
+        lzSynergy.CcmTask_Create("Gone meanwhile", "kestrel", "Weltavel/3", lstrTask)
+        Using lzDialogs As New Dialogs(Function(s) As Object
+                                           If s.StartsWith("Which") Then Return lstrTask
+                                           lzSynergy.Ccm_Command("delete " & SynergyFunctions.CcmTask_FileSpec(lstrTask))
+                                           Return DialogResult.OK
+                                       End Function)
+            lzMenu.cmdTaskDelete.PerformClick()
+        End Using
+        Assert.Matches("Executing command : delete task" & lstrTask & "-1[\s\S]*Task '" & lstrTask & "' does not exist.", File.ReadAllText(mzRun.Opened.Last))
+    End Sub
+
+    <Fact>
+    Public Sub BaselineKeepsItsDescriptionAndPurposeAndNamesSplitIntoProjectAndVersion()
+        Dim lzSynergy As New SynergyFunctions
+        Assert.Equal(0, lzSynergy.CcmBaseline_Create("31Build9", "3.1 Build 9", "Weltavel/3", "System Testing", New KeyedCollection, "3int"))
+        Assert.Contains("Creating baseline 31Build9 (3.1 Build 9) for System Testing", lzSynergy.Output)
+        Dim lstrProject As String = "", lstrVersion As String = ""
+        SynergyFunctions.CcmProjectVersion_Split("Weltavel_Backend-3kestrel", lstrProject, lstrVersion)
+        Assert.Equal({"Weltavel_Backend", "3kestrel"}, {lstrProject, lstrVersion})
     End Sub
 
     <Fact>
