@@ -68,8 +68,9 @@ Partial Public Class Form_InstallWeltavel
             mzSeverVariables.PlugMasterDirectories.Add("P:\ZalvaRen\Weltavel Databases\ZalvaRenUDMSCOPY\PluginsMasterDir")
         End If
 
-        ' Quantum sets no DownloadDirectory, which is why its download step starts unchecked
-        ' below.
+        ' Quantum sets no DownloadDirectory and no upload folder, which is why its download and
+        ' copy steps start unchecked below: its install folder is where the baseline puts the
+        ' files.
         If reInstallServer = eInstallServer.Quantum Then
             mzSeverVariables.UpLoadDirectoryRoot = ""
             mzSeverVariables.InstallDirectoryRoot = "P:\WorkAreas\propel\_DSL\Weltavel Installations"
@@ -104,8 +105,8 @@ Partial Public Class Form_InstallWeltavel
                 AddItemsToListview(gstr0000StopAtNextOpportunity, False)
 
                 AddItemsToListview(gstr0100Prelims, True)
-                AddItemsToListview(gstr0200CopyToInstallDir, True)
-                ' Unchecked by default because Quantum has no download directory.
+                ' Unchecked by default because Quantum has no upload or download directory.
+                AddItemsToListview(gstr0200CopyToInstallDir, False)
                 AddItemsToListview(gstr0400CopyGUIClientToDownload, False)
                 AddItemsToListview(gstr0500StopServices, True)
                 AddItemsToListview(gstr0600InstallMSIs, True)

@@ -128,6 +128,12 @@ Public Class InstallTests
             Assert.Equal({False, True, True, False}, lzDialogs.Texts.Where(Function(t) t.StartsWith("Status of Services")).Select(Function(t) t.Contains("= Stopped")))
             Assert.StartsWith("(On Thruster) Copy the install dir ", lzDialogs.Texts.Last)
         End Using
+        lzMenu.cmdInstallQuantum.PerformClick()
+        Using lzDialogs As New Dialogs(Function(s) If(s.StartsWith("Would you prefer"), DialogResult.No, DialogResult.OK))
+            Application.OpenForms.OfType(Of Form_InstallWeltavel).Last.cmdGo.PerformClick()
+            Assert.DoesNotContain(lzDialogs.Texts, Function(t) t.Contains("Exception"))
+            Assert.StartsWith("(On Thruster) Copy the install dir ", lzDialogs.Texts.Last)
+        End Using
         Dim lstrInstall As String = "d:\Weltavel Installations\3.0Build36"
         Assert.Equal("Weltavel Eval Setup.msi", File.ReadAllText("d:\Weltavel Installations\WeltavelDownloadDirectory\Eval3036.msi"))
         Assert.True(File.Exists("d:\Weltavel Installations\WeltavelDownloadDirectory\Client3036.msi"))
