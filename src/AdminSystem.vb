@@ -56,7 +56,9 @@ Module AdminSystem
         If lstrMSI <> "" Then
             ' We want to DO MSIContents
 
-            System.Windows.Forms.Application.Run(Form_MSIContents.Display(lstrMSI))
+            ' Display gives Nothing, after its message, when the MSI cannot be read.
+            Dim lzMSIContents As Form_MSIContents = Form_MSIContents.Display(lstrMSI)
+            If Not lzMSIContents Is Nothing Then System.Windows.Forms.Application.Run(lzMSIContents)
 
             ' Returning here stops the later switches from being looked at once the form has
             ' closed.

@@ -131,6 +131,9 @@ Public Class Form_MSIContents
         lstrError = lobjRunProcess.Error
 
         If lobjRunProcess.ExitCode <> 0 Then
+            Cursor.Current = Cursors.Default
+            MsgBox("Unable to read the contents of " & rstrMSIFile & vbCrLf & lstrError)
+            Return lobjRunProcess.ExitCode
         End If
 
         'Now parse the output string

@@ -39,6 +39,11 @@ Public Class MSIContentsTests
         Assert.Equal("MSI Contents of " & lstrMsi, Grid.Text)
         Assert.Equal({"File", "Version", "Size"}, CType(Grid.grdData.DataSource, DataTable).Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
         Assert.Equal({"weltavel gui.exe|3.1.7.0|11", "weltavel common.dll|3.1.7.2|6", "readme.txt||7"}, Rows(Grid))
+        Using lzDialogs As New Dialogs
+            Assert.Null(Form_MSIContents.Display(Path.Combine(mzRun.Folder, "msibuild", "readme.txt")))
+            Assert.StartsWith("Unable to read the contents of ", lzDialogs.Texts.Single)
+        End Using
+        Assert.Equal("MSI Contents of " & lstrMsi, Grid.Text)
     End Sub
 
     <Fact>
