@@ -78,7 +78,7 @@ Module AdminSystem
 
         If lstrCheckDB <> "" Then
             ' We want to DO a ccmdbcheck
-            MsgBox("Do a Check of :" & lstrCheckDB)
+            Console.WriteLine("Do a Check of :" & lstrCheckDB)
             Call ccmdb_check(lstrCheckDB)
             Exit Sub
         End If
@@ -140,11 +140,11 @@ Module AdminSystem
             ' All three completion phrases must appear, or the status is a serious error. When
             ' they do appear, any WARNING or ERROR text adds a marker, and only with neither is it
             ' reported as successful.
-            If ((lstrMessage.IndexOf("CM Synergy database checked out OK") > 0) And (lstrMessage.IndexOf("is packed") > 0) And (lstrMessage.IndexOf("unlocked database") > 0)) Then
-                If lstrMessage.IndexOf("WARNING") > 0 Then
+            If ((lstrMessage.IndexOf("CM Synergy database checked out OK") >= 0) And (lstrMessage.IndexOf("is packed") >= 0) And (lstrMessage.IndexOf("unlocked database") >= 0)) Then
+                If lstrMessage.IndexOf("WARNING") >= 0 Then
                     lstrEMailStatus = lstrEMailStatus & " * WARNINGS * "
                 End If
-                If lstrMessage.IndexOf("ERROR") > 0 Then
+                If lstrMessage.IndexOf("ERROR") >= 0 Then
                     lstrEMailStatus = lstrEMailStatus & " * * ERRORS * * "
                 End If
                 If lstrEMailStatus.Length = 0 Then
@@ -199,7 +199,7 @@ Module AdminSystem
 
         Call lzSynergy.Ccmdb_check(rstrSynergyDB, lstrOutput)
 
-        If (lstrOutput.IndexOf("CM Synergy database checked out OK") > 0) Then
+        If (lstrOutput.IndexOf("CM Synergy database checked out OK") >= 0) Then
             lzMail.Subject = "Checking Synergy Database """ & rstrSynergyDB & """ Ended Successfully"
 
         Else

@@ -35,7 +35,7 @@ Public Class SynergyTests
     <Fact>
     Public Sub CheckMailsStartAndResult()
         Dim lzCheck = GetType(Global.AdminSystem.AdminSystem).GetMethod("ccmdb_check", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
-        lzCheck.Invoke(Nothing, {"Propel"})
+        RunFolder.Run("timeout", "60 mono """ & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AdminSystem.exe") & """ -ccmdbcheck \""Propel\""")
         lzCheck.Invoke(Nothing, {"Nowhere"})
         Dim lstrMail As String = mzRun.Mail
         Assert.Contains("Checking Synergy Database ""Propel"" Starting...", lstrMail)
