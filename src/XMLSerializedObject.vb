@@ -60,8 +60,8 @@ Public Class XMLSerializedObject
         Dim lzChildNodeList As XmlNodeList
         Dim lzChildNode As XmlNode
 
-        ' A node without children returns an empty list.
-        If mzNode.ChildNodes.Count > 0 Then
+        ' A node without children, or an SO without Values, returns an empty list.
+        If mzNode.ChildNodes.Count > 0 AndAlso Not mzNode.SelectSingleNode("SO/Values") Is Nothing Then
             lzChildNodeList = mzNode.SelectSingleNode("SO/Values").ChildNodes
             For Each lzChildNode In lzChildNodeList
                 ' Each entry wraps the child element itself, so its own accessors look for an SO

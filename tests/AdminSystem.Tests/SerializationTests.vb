@@ -35,6 +35,7 @@ Public Class SerializationTests
         Dim lzMissing As New XMLSerializedObject(WeltavelXMLSerializer.GetXMLFormattedString(New Strings("p")))
         Assert.Throws(Of XMLKeyNotFoundException)(Function() lzMissing.GetValue("Value9"))
         Assert.Equal("none", lzMissing.GetValue("Value9", "none"))
+        Assert.Equal(0, New StringCollection(New XMLSerializedObject("<SO ClassName=""StringCollection"" />")).Count)
     End Sub
 
     <Fact>
