@@ -155,8 +155,14 @@ End Class
 ''' </summary>
 Public Class myServiceController
     Private mServiceController As ServiceProcess.ServiceController
+    ''' <summary>
+    ''' Named in the messages, as DisplayName asks the service manager again, which fails for a
+    ''' service that is not installed.
+    ''' </summary>
+    Private mstrServiceName As String
 
     Public Sub New(ByVal rstrServiceName As String)
+        mstrServiceName = rstrServiceName
         Try
             ' If this throws, the message is shown and the controller field stays Nothing.
             mServiceController = New ServiceController(rstrServiceName)
@@ -177,7 +183,7 @@ Public Class myServiceController
                 mServiceController.Refresh()
                 GetServiceStatus = mServiceController.Status()
             Catch lzEx As Exception
-                MsgBox("Unable to Get Service Status: " & mServiceController.DisplayName & vbCrLf & lzEx.ToString)
+                MsgBox("Unable to Get Service Status: " & mstrServiceName & vbCrLf & lzEx.ToString)
             End Try
 
         End Get
@@ -188,7 +194,8 @@ Public Class myServiceController
 
         Try
             ' Only a running service that accepts stop is stopped. A paused or pending service is
-            ' left as it is.
+            ' left as it is. Refresh reads the status anew, as another program may have changed it.
+            mServiceController.Refresh()
             If mServiceController.Status = ServiceControllerStatus.Running Then
                 If mServiceController.CanStop Then
                     mServiceController.Stop()
@@ -203,7 +210,7 @@ Public Class myServiceController
                 End If
             End If
         Catch lzEx As Exception
-            MsgBox("Unable to Stop Service: " & mServiceController.DisplayName & vbCrLf & lzEx.ToString)
+            MsgBox("Unable to Stop Service: " & mstrServiceName & vbCrLf & lzEx.ToString)
         End Try
 
     End Sub
@@ -238,7 +245,8 @@ Public Class myServiceController
 
         Try
             ' Only a stopped service is started. The wait matches StopService, about 100 seconds,
-            ' and ends silently on timeout.
+            ' and ends silently on timeout. The status is read anew, as in StopService.
+            mServiceController.Refresh()
             If mServiceController.Status = ServiceControllerStatus.Stopped Then
                 mServiceController.Start()
                 For i = 1 To 50
@@ -249,7 +257,7 @@ Public Class myServiceController
                 Next
             End If
         Catch lzEx As Exception
-            MsgBox("Unable to Start Service: " & mServiceController.DisplayName & vbCrLf & lzEx.ToString)
+            MsgBox("Unable to Start Service: " & mstrServiceName & vbCrLf & lzEx.ToString)
         End Try
 
     End Sub

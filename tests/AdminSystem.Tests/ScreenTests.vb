@@ -37,6 +37,33 @@ Public Class ScreenTests
             lzMenu.cmdServices_Start.PerformClick()
             Assert.Equal({lzStatuses("Running"), lzStatuses("Stopped"), lzStatuses("Stopped"), lzStatuses("Running")}, lzDialogs.Texts)
         End Using
+
+        ' Stopped by another screen while the first box is open: Start reads the status anew.
+        Dim lblnStopped As Boolean
+        Using lzDialogs As New Dialogs(Function(s)
+                                           If Not lblnStopped Then Call New ServiceController_Weltavel().StopAllServices()
+                                           lblnStopped = True
+                                           Return DialogResult.OK
+                                       End Function)
+            lzMenu.cmdServices_Start.PerformClick()
+            Assert.Equal(lzStatuses("Running"), lzDialogs.Texts.Last)
+        End Using
+
+        ' A service that is not installed is named in each message, and the run goes on.
+        Dim lstrServices As String = File.ReadAllText("services.txt")
+        Try
+            File.WriteAllText("services.txt", lstrServices.Replace("Weltavel Index Server|Running" & vbLf, ""))
+            Using lzDialogs As New Dialogs
+                lzMenu.cmdServices_StopIndex.PerformClick()
+                lzMenu.cmdServices_StartIndex.PerformClick()
+                Dim lzFirstLines As List(Of String) = lzDialogs.Texts.Select(Function(t) t.Split(CChar(vbCr))(0)).ToList
+                Assert.Contains("Unable to Get Service Status: Weltavel Index Server", lzFirstLines)
+                Assert.Contains("Unable to Stop Service: Weltavel Index Server", lzFirstLines)
+                Assert.Contains("Unable to Start Service: Weltavel Index Server", lzFirstLines)
+            End Using
+        Finally
+            File.WriteAllText("services.txt", lstrServices)
+        End Try
     End Sub
 
     <Fact>
