@@ -628,7 +628,7 @@ End Class
 		' passed in stays as it was.
 		rzDeletions = lzShadowL
 		rzMatches = lzMatches
-		If lzShadowL.ToString = "" And lzShadowR.ToString = "" Then
+		If lzShadowL.Count = 0 And lzShadowR.Count = 0 Then
 			Return True
 		Else
 			Return False

@@ -66,7 +66,8 @@ Public Module GeneralWeltavelFunctions
         SplitUsingRegularExpression(strKeyA, strTextMatch, lzNonMatchesA, lzMatchesA)
         SplitUsingRegularExpression(strKeyB, strTextMatch, lzNonMatchesB, lzMatchesB)
 
-        For lintLoop = 0 To lzNonMatchesA.Count - 1
+        ' Only the parts both keys have are compared; keys equal that far are not greater.
+        For lintLoop = 0 To Math.Min(lzNonMatchesA.Count, lzNonMatchesB.Count) - 1
             If lzNonMatchesA(lintLoop) > lzNonMatchesB(lintLoop) Then
                 Return True
             ElseIf lzNonMatchesA(lintLoop) < lzNonMatchesB(lintLoop) Then

@@ -63,6 +63,8 @@ Public Class eMail
             mzMailmsg.Subject = "(" & Now.ToString & ")   " & Subject
             mzMailmsg.Body = Body
             Dim lzAttachment As MailAttachment
+            ' Cleared first, so a second send of the same mail carries each attachment once.
+            mzMailmsg.Attachments.Clear()
             For Each lzAttachment In mcolAttachments
                 mzMailmsg.Attachments.Add(lzAttachment)
             Next lzAttachment
