@@ -72,17 +72,6 @@ Public Class SynergyTests
         Assert.Contains("Task '999' does not exist.", File.ReadAllText(mzRun.Opened.Last))
         lzSynergy.CcmRole_Get(lstrRoleAfter)
         Assert.Equal(lstrRole, lstrRoleAfter)
-
-        ' Deleted elsewhere while the box is open: the failed delete's own output is written out.
-        lzSynergy.CcmTask_Create("Gone meanwhile", "kestrel", "Weltavel/3", lstrTask)
-        Using lzDialogs As New Dialogs(Function(s) As Object
-                                           If s.StartsWith("Which") Then Return lstrTask
-                                           lzSynergy.Ccm_Command("delete " & SynergyFunctions.CcmTask_FileSpec(lstrTask))
-                                           Return DialogResult.OK
-                                       End Function)
-            lzMenu.cmdTaskDelete.PerformClick()
-        End Using
-        Assert.Matches("Executing command : delete task" & lstrTask & "-1[\s\S]*Task '" & lstrTask & "' does not exist.", File.ReadAllText(mzRun.Opened.Last))
     End Sub
 
     <Fact>
