@@ -120,7 +120,7 @@ Public Module Constants
 
 #Region " Methods "
 
-        Public Function ResolveObjectReferences(ByVal zzzzzzzzzzz As String) As String
+        Public Function ResolveObjectReferences(ByVal rstrText As String) As String
 
         End Function
 

@@ -58,12 +58,12 @@ End Class
 
 	Public Function SerializeObject() As SerializedObject Implements IWeltavelSerializable.SerializeObject
 		Dim lzSO As New SerializedObject(Me.GetType.Name, Nothing)
-		Dim lZoMember As IWeltavelSerializable
+		Dim lzMember As IWeltavelSerializable
 		Dim lstrValue As String
 		' Every member must implement IWeltavelSerializable. The result is named by the runtime
 		' type, so a derived list serializes under its own name.
-		For Each lZoMember In Me
-			lstrValue = lZoMember.SerializeObject.ToString
+		For Each lzMember In Me
+			lstrValue = lzMember.SerializeObject.ToString
 			lzSO.Values.Add(lstrValue)
 		Next
 		Return lzSO

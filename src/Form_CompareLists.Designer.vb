@@ -24,7 +24,7 @@ Partial Class Form_CompareLists
     Friend WithEvents cmdClear1 As System.Windows.Forms.Button
     Friend WithEvents cmdClear2 As System.Windows.Forms.Button
     Friend WithEvents cmdRemoveDuplicates As System.Windows.Forms.Button
-    Friend WithEvents cmsCSVToList As System.Windows.Forms.Button
+    Friend WithEvents cmdCSVToList As System.Windows.Forms.Button
     Friend WithEvents cmdListToCSV As System.Windows.Forms.Button
     Friend WithEvents cmdSort As System.Windows.Forms.Button
     Friend WithEvents cmdSwap As System.Windows.Forms.Button
@@ -36,7 +36,7 @@ Partial Class Form_CompareLists
         Me.cmdClear1 = New System.Windows.Forms.Button()
         Me.cmdClear2 = New System.Windows.Forms.Button()
         Me.cmdRemoveDuplicates = New System.Windows.Forms.Button()
-        Me.cmsCSVToList = New System.Windows.Forms.Button()
+        Me.cmdCSVToList = New System.Windows.Forms.Button()
         Me.cmdListToCSV = New System.Windows.Forms.Button()
         Me.cmdSort = New System.Windows.Forms.Button()
         Me.cmdSwap = New System.Windows.Forms.Button()
@@ -95,13 +95,13 @@ Partial Class Form_CompareLists
         Me.cmdRemoveDuplicates.TabIndex = 5
         Me.cmdRemoveDuplicates.Text = "Find Unique Values"
         '
-        'cmsCSVToList
+        'cmdCSVToList
         '
-        Me.cmsCSVToList.Location = New System.Drawing.Point(216, 160)
-        Me.cmsCSVToList.Name = "cmsCSVToList"
-        Me.cmsCSVToList.Size = New System.Drawing.Size(72, 24)
-        Me.cmsCSVToList.TabIndex = 6
-        Me.cmsCSVToList.Text = "CSV to List"
+        Me.cmdCSVToList.Location = New System.Drawing.Point(216, 160)
+        Me.cmdCSVToList.Name = "cmdCSVToList"
+        Me.cmdCSVToList.Size = New System.Drawing.Size(72, 24)
+        Me.cmdCSVToList.TabIndex = 6
+        Me.cmdCSVToList.Text = "CSV to List"
         '
         'cmdListToCSV
         '
@@ -143,7 +143,7 @@ Partial Class Form_CompareLists
         Me.Controls.Add(Me.cmdSwap)
         Me.Controls.Add(Me.cmdSort)
         Me.Controls.Add(Me.cmdListToCSV)
-        Me.Controls.Add(Me.cmsCSVToList)
+        Me.Controls.Add(Me.cmdCSVToList)
         Me.Controls.Add(Me.cmdRemoveDuplicates)
         Me.Controls.Add(Me.cmdClear2)
         Me.Controls.Add(Me.cmdClear1)

@@ -80,10 +80,7 @@ Public Class Form_CompareLists
         txtList2.Text = ""
     End Sub
 
-    ''' <summary>
-    ''' The Handles clause, not the method name, ties this handler to the cmsCSVToList button.
-    ''' </summary>
-    Private Sub cmdCSVToList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmsCSVToList.Click
+    Private Sub cmdCSVToList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCSVToList.Click
         Dim sList1 As Strings
         sList1 = New Strings(txtList1.Text)
         txtList1.Text = sList1.ToStringCRLF
@@ -115,22 +112,22 @@ Public Class Form_CompareLists
     End Sub
     Private Sub cmdSort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSort.Click
         Dim ar1 As String() = Split(Replace(txtList1.Text, vbCrLf, vbLf), vbLf)
-        Dim zzList1 As New Strings
+        Dim sList1 As New Strings
         ' This is the same load and sort as the unique-entries report, but the result replaces the
         ' box text instead of going to a file.
-        zzList1.AddIfNotPresent(ar1)
-        zzList1.Sort()
-        txtList1.Text = zzList1.ToStringCRLF
+        sList1.AddIfNotPresent(ar1)
+        sList1.Sort()
+        txtList1.Text = sList1.ToStringCRLF
     End Sub
     Private Sub btnTrim1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTrim1.Click
         Dim ar1 As String() = Split(Replace(txtList1.Text, vbCrLf, vbLf), vbLf)
-        Dim zzList1 As New Strings
-        zzList1.AddIfNotPresent(ar1)
+        Dim sList1 As New Strings
+        sList1.AddIfNotPresent(ar1)
         ' This calls the form's own Trim below, because the class member hides the VB string
         ' function of the same name. Trimming runs after the load, so AddIfNotPresent sees the
         ' untrimmed text.
-        Trim(zzList1)
-        txtList1.Text = zzList1.ToStringCRLF
+        Trim(sList1)
+        txtList1.Text = sList1.ToStringCRLF
     End Sub
     ''' <summary>
     ''' Edits each item in place through the indexer. An empty list runs no iterations.

@@ -9,7 +9,7 @@ Partial Public Class Form_InstallWeltavel
     Private mstrLogFileDir As String
     Dim mzServiceController_Weltavel As ServiceController_Weltavel
 
-    Private mzSeverVariables As New ServerVariables
+    Private mzServerVariables As New ServerVariables
     Private meInstallServer As eInstallServer
 
     Dim gstr0000StopAtNextOpportunity As String = "Stop processing at the end of the next operation"
@@ -59,32 +59,32 @@ Partial Public Class Form_InstallWeltavel
 
         ' Any server not matched below leaves its paths Nothing.
         If reInstallServer = eInstallServer.Oakwood Then
-            mzSeverVariables.UpLoadDirectoryRoot = "P:\WorkAreas\propel\_DSL\Weltavel Installations"
-            mzSeverVariables.InstallDirectoryRoot = "d:\Weltavel Installations"
-            mzSeverVariables.DownloadDirectory = "d:\Weltavel Installations\WeltavelDownloadDirectory"
+            mzServerVariables.UpLoadDirectoryRoot = "P:\WorkAreas\propel\_DSL\Weltavel Installations"
+            mzServerVariables.InstallDirectoryRoot = "d:\Weltavel Installations"
+            mzServerVariables.DownloadDirectory = "d:\Weltavel Installations\WeltavelDownloadDirectory"
 
-            mzSeverVariables.PlugMasterDirectories.Add("C:\Documents and Settings\All Users\Application Data\ZalvaRen\Weltavel\Server\ZalvaRenUDMSCopy\PluginsMasterDir")
-            mzSeverVariables.PlugMasterDirectories.Add("P:\ZalvaRen\Weltavel Databases\UDMSDemonstration\PluginsMasterDir")
-            mzSeverVariables.PlugMasterDirectories.Add("P:\ZalvaRen\Weltavel Databases\ZalvaRenUDMSCOPY\PluginsMasterDir")
+            mzServerVariables.PlugMasterDirectories.Add("C:\Documents and Settings\All Users\Application Data\ZalvaRen\Weltavel\Server\ZalvaRenUDMSCopy\PluginsMasterDir")
+            mzServerVariables.PlugMasterDirectories.Add("P:\ZalvaRen\Weltavel Databases\UDMSDemonstration\PluginsMasterDir")
+            mzServerVariables.PlugMasterDirectories.Add("P:\ZalvaRen\Weltavel Databases\ZalvaRenUDMSCOPY\PluginsMasterDir")
         End If
 
         ' Quantum sets no DownloadDirectory and no upload folder, which is why its download and
         ' copy steps start unchecked below: its install folder is where the baseline puts the
         ' files.
         If reInstallServer = eInstallServer.Quantum Then
-            mzSeverVariables.UpLoadDirectoryRoot = ""
-            mzSeverVariables.InstallDirectoryRoot = "P:\WorkAreas\propel\_DSL\Weltavel Installations"
+            mzServerVariables.UpLoadDirectoryRoot = ""
+            mzServerVariables.InstallDirectoryRoot = "P:\WorkAreas\propel\_DSL\Weltavel Installations"
         End If
 
         If reInstallServer = eInstallServer.Thruster Then
-            mzSeverVariables.UpLoadDirectoryRoot = "D:\Websites\ZalvaRen"
-            mzSeverVariables.InstallDirectoryRoot = "D:\_Weltavel Installs"
-            mzSeverVariables.DownloadDirectory = "D:\Websites\ZalvaRen\Downloads\Weltavel"
+            mzServerVariables.UpLoadDirectoryRoot = "D:\Websites\ZalvaRen"
+            mzServerVariables.InstallDirectoryRoot = "D:\_Weltavel Installs"
+            mzServerVariables.DownloadDirectory = "D:\Websites\ZalvaRen\Downloads\Weltavel"
 
-            mzSeverVariables.PlugMasterDirectories.Add("C:\Documents and Settings\All Users\Application Data\ZalvaRen\Weltavel\Server\ZalvaRenUDMS\PluginsMasterDir")
-            mzSeverVariables.PlugMasterDirectories.Add("C:\Documents and Settings\All Users\Application Data\ZalvaRen\Weltavel\Server\ZalvaRenUDMSTest1\PluginsMasterDir")
-            mzSeverVariables.TestDatabase_CopyFrom = ""
-            mzSeverVariables.TestDatabase_CopyFrom = ""
+            mzServerVariables.PlugMasterDirectories.Add("C:\Documents and Settings\All Users\Application Data\ZalvaRen\Weltavel\Server\ZalvaRenUDMS\PluginsMasterDir")
+            mzServerVariables.PlugMasterDirectories.Add("C:\Documents and Settings\All Users\Application Data\ZalvaRen\Weltavel\Server\ZalvaRenUDMSTest1\PluginsMasterDir")
+            mzServerVariables.TestDatabase_CopyFrom = ""
+            mzServerVariables.TestDatabase_CopyFrom = ""
         End If
 
         Select Case meInstallServer
@@ -150,9 +150,9 @@ Partial Public Class Form_InstallWeltavel
 
             ' Paths are built before the empty-build check below. They are not used until a step
             ' runs.
-            mzSeverVariables.UpLoadDirectory = mzSeverVariables.UpLoadDirectoryRoot & "\" & strWeltavelRelease
-            mzSeverVariables.InstallDirectory = mzSeverVariables.InstallDirectoryRoot & "\" & strWeltavelRelease
-            mzSeverVariables.InstallDirectoryPluginsITDev = mzSeverVariables.InstallDirectory & "\" & "Plugins ITDEV " & strWeltavelRelease
+            mzServerVariables.UpLoadDirectory = mzServerVariables.UpLoadDirectoryRoot & "\" & strWeltavelRelease
+            mzServerVariables.InstallDirectory = mzServerVariables.InstallDirectoryRoot & "\" & strWeltavelRelease
+            mzServerVariables.InstallDirectoryPluginsITDev = mzServerVariables.InstallDirectory & "\" & "Plugins ITDEV " & strWeltavelRelease
 
             ' Only the build number is checked here; an empty release still passes.
             If txtBuildVersion_z.Text = "" Then
@@ -176,12 +176,12 @@ Partial Public Class Form_InstallWeltavel
 
                 ' The install folder is created first so the top-level files have a destination to
                 ' copy into.
-                System.IO.Directory.CreateDirectory(mzSeverVariables.InstallDirectory)
-                RecursiveCopyFiles(mzSeverVariables.UpLoadDirectory, mzSeverVariables.InstallDirectory, True, True)
+                System.IO.Directory.CreateDirectory(mzServerVariables.InstallDirectory)
+                RecursiveCopyFiles(mzServerVariables.UpLoadDirectory, mzServerVariables.InstallDirectory, True, True)
 
-                FileOperations.OpenFile(mzSeverVariables.InstallDirectory)
+                FileOperations.OpenFile(mzServerVariables.InstallDirectory)
 
-                UpdateProgress("Installation files copied to " & mzSeverVariables.InstallDirectory)
+                UpdateProgress("Installation files copied to " & mzServerVariables.InstallDirectory)
 
                 If OKToContinue("Installation files copied to Install Directory.") = False Then
                     Exit Sub
@@ -192,14 +192,14 @@ Partial Public Class Form_InstallWeltavel
             If IsListViewItemChecked(gstr0400CopyGUIClientToDownload) Then
                 UpdateProgress("Copy Weltavel GUI install to the Web site download dir")
 
-                System.IO.Directory.CreateDirectory(mzSeverVariables.DownloadDirectory)
+                System.IO.Directory.CreateDirectory(mzServerVariables.DownloadDirectory)
                 ' Overwrite is on, so running the same build again replaces the published
                 ' packages.
-                System.IO.File.Copy(mzSeverVariables.InstallDirectory & "\" & "Weltavel GUI Client Setup.msi", mzSeverVariables.DownloadDirectory & "\" & "Client" & strWeltavelRelease_ForDatabaseFilename & ".msi", True)
-                System.IO.File.Copy(mzSeverVariables.InstallDirectory & "\" & "Weltavel Eval Setup.msi", mzSeverVariables.DownloadDirectory & "\" & "Eval" & strWeltavelRelease_ForDatabaseFilename & ".msi", True)
-                System.IO.File.Copy(mzSeverVariables.InstallDirectory & "\" & "Weltavel Server Utils Setup.msi", mzSeverVariables.DownloadDirectory & "\" & "Utils" & strWeltavelRelease_ForDatabaseFilename & ".msi", True)
+                System.IO.File.Copy(mzServerVariables.InstallDirectory & "\" & "Weltavel GUI Client Setup.msi", mzServerVariables.DownloadDirectory & "\" & "Client" & strWeltavelRelease_ForDatabaseFilename & ".msi", True)
+                System.IO.File.Copy(mzServerVariables.InstallDirectory & "\" & "Weltavel Eval Setup.msi", mzServerVariables.DownloadDirectory & "\" & "Eval" & strWeltavelRelease_ForDatabaseFilename & ".msi", True)
+                System.IO.File.Copy(mzServerVariables.InstallDirectory & "\" & "Weltavel Server Utils Setup.msi", mzServerVariables.DownloadDirectory & "\" & "Utils" & strWeltavelRelease_ForDatabaseFilename & ".msi", True)
 
-                UpdateProgress("Weltavel GUI, Eval and Server Utils copied to Download dir : " & mzSeverVariables.DownloadDirectory)
+                UpdateProgress("Weltavel GUI, Eval and Server Utils copied to Download dir : " & mzServerVariables.DownloadDirectory)
 
                 If OKToContinue("Weltavel GUI, Eval & Server Utilities copied to Download dir") = False Then
                     Exit Sub
@@ -227,15 +227,15 @@ Partial Public Class Form_InstallWeltavel
             If IsListViewItemChecked(gstr0600InstallMSIs) Then
                 UpdateProgress("Installing the MSI files")
 
-                FileOperations.OpenFile(mzSeverVariables.InstallDirectory)
+                FileOperations.OpenFile(mzServerVariables.InstallDirectory)
 
-                FileOperations.OpenFile(mzSeverVariables.InstallDirectory & "\" & "Weltavel Server Utils Setup.msi")
+                FileOperations.OpenFile(mzServerVariables.InstallDirectory & "\" & "Weltavel Server Utils Setup.msi")
                 ' The message box holds the run until the operator confirms this installer has
                 ' finished, before the next one is opened.
                 MsgBox("Click when Server Utililities Update is complete")
                 UpdateProgress("Weltavel Server Utils Installed")
 
-                FileOperations.OpenFile(mzSeverVariables.InstallDirectory & "\" & "Weltavel Service Setup.msi")
+                FileOperations.OpenFile(mzServerVariables.InstallDirectory & "\" & "Weltavel Service Setup.msi")
                 MsgBox("Click when Weltavel Server Setup is complete")
                 MsgBox("Were there any bespoke Weltavel Exits on this server that now need to be replaced?")
 
@@ -243,9 +243,9 @@ Partial Public Class Form_InstallWeltavel
 
                 ' Answering No opens the standard GUI client; Yes opens the Eval setup.
                 If MsgBox("Would you prefer to install the Evaluation version of Weltavel (which allows a local server) as opposed to the standard GUI (cannot run with a local server)", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
-                    FileOperations.OpenFile(mzSeverVariables.InstallDirectory & "\" & "Weltavel GUI Client Setup.msi")
+                    FileOperations.OpenFile(mzServerVariables.InstallDirectory & "\" & "Weltavel GUI Client Setup.msi")
                 Else
-                    FileOperations.OpenFile(mzSeverVariables.InstallDirectory & "\" & "Weltavel Eval Setup.msi")
+                    FileOperations.OpenFile(mzServerVariables.InstallDirectory & "\" & "Weltavel Eval Setup.msi")
                 End If
 
                 MsgBox("Click when Weltavel Client install is complete")
@@ -265,20 +265,20 @@ Partial Public Class Form_InstallWeltavel
                 Dim strFilesCopied, strMsg As String
                 ' For Quantum this collection is empty, so the step copies nothing but still
                 ' reports and prompts.
-                For Each strDirectory In mzSeverVariables.PlugMasterDirectories
+                For Each strDirectory In mzServerVariables.PlugMasterDirectories
 
                     strMasterDir = strDirectory
 
                     ' Overwrites the DLL in each master folder, and each folder must already
                     ' exist. The first failure aborts the loop through the outer Catch.
-                    System.IO.File.Copy(mzSeverVariables.InstallDirectoryPluginsITDev & "\" & "weltavel plugins IT Dev.dll", strMasterDir & "\" & "weltavel plugins IT Dev.dll", True)
+                    System.IO.File.Copy(mzServerVariables.InstallDirectoryPluginsITDev & "\" & "weltavel plugins IT Dev.dll", strMasterDir & "\" & "weltavel plugins IT Dev.dll", True)
 
 
                     ' strFilesCopied starts as Nothing, which VB concatenation treats as an empty
                     ' string.
                     strFilesCopied = strFilesCopied & vbTab & strMasterDir & vbCrLf
                 Next
-                strMsg = "Plugins: " & vbCrLf & "    weltavel plugins IT Dev.dll" & vbCrLf & vbCrLf & "Copied from:" & vbCrLf & mzSeverVariables.InstallDirectoryPluginsITDev & vbCrLf & vbCrLf & "Copied to:" & vbCrLf & strFilesCopied
+                strMsg = "Plugins: " & vbCrLf & "    weltavel plugins IT Dev.dll" & vbCrLf & vbCrLf & "Copied from:" & vbCrLf & mzServerVariables.InstallDirectoryPluginsITDev & vbCrLf & vbCrLf & "Copied to:" & vbCrLf & strFilesCopied
                 UpdateProgress(strMsg)
 
                 If OKToContinue("Plugins copied") = False Then
@@ -340,7 +340,7 @@ Partial Public Class Form_InstallWeltavel
 
             ' This is a manual reminder only; nothing is copied by the tool. It is asked even when
             ' the stop item skipped every step.
-            If OKToContinue("(On Thruster) Copy the install dir " & vbCrLf & mzSeverVariables.InstallDirectory & vbCrLf & "to \\203.0.113.10\zalvaren\backups\WeltavelDatabaseBackups") = False Then
+            If OKToContinue("(On Thruster) Copy the install dir " & vbCrLf & mzServerVariables.InstallDirectory & vbCrLf & "to \\203.0.113.10\zalvaren\backups\WeltavelDatabaseBackups") = False Then
                 Exit Sub
             End If
 

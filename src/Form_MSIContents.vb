@@ -102,7 +102,7 @@ Public Class Form_MSIContents
         Dim lintRetVal As Integer
         Dim lsngFiles As Integer
         Dim lstrError As String
-        Dim lstrCompany As String
+        Dim lstrFileName As String
         Dim lstrInnerString As String
         Dim llngFileNo As Integer
         Dim lstrFileType As String
@@ -148,18 +148,18 @@ Public Class Form_MSIContents
             'Parse the orginal string into seperate variables. 
             'starts from the back, makes sure we get the filename.
             ZalvaRen.Utilities.StringFunctions.ParseVar(lstrOuterString, _
-             "", "|", lstrCompany, _
+             "", "|", lstrFileName, _
              ".", lstrFileType, _
              " ", lstrSize, " ", lstrVersion, " ", _
              "", "", "", "", "", "", "", "", "")
 
-            If lstrCompany = "" Then
+            If lstrFileName = "" Then
                 'skip this
             Else
                 Dim dr As DataRow = dt.NewRow
                 ' Rejoins name and extension; the Replace turns "setup..exe" into "setup.exe" when
                 ' the name part already ends in a dot.
-                dr("File") = (lstrCompany & "." & lstrFileType).Replace("..", ".")
+                dr("File") = (lstrFileName & "." & lstrFileType).Replace("..", ".")
                 dr("Version") = lstrVersion
                 dr("Size") = lstrSize
                 dt.Rows.Add(dr)

@@ -104,7 +104,7 @@ Public Class ScreenTests
         Dim lzForm As New Form_CompareLists
         lzForm.Show()
         lzForm.txtList1.Text = "x, y,,z"
-        lzForm.cmsCSVToList.PerformClick()
+        lzForm.cmdCSVToList.PerformClick()
         Assert.Equal("x" & vbCrLf & " y" & vbCrLf & "z", lzForm.txtList1.Text)
         lzForm.txtList1.Text = lzForm.txtList1.Text.Replace(vbCrLf, vbLf)
         lzForm.cmdListToCSV.PerformClick()
