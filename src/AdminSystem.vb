@@ -49,7 +49,7 @@ Module AdminSystem
 
 
         ' Do we want to show the contents of an MSI?
-        StringFunctions.ParseVar(mstrCommands, Nothing, "-msi " & Chr(34), lstrMSI, Chr(34), Nothing, "", "", "", "", "", "", "", "", "", "", "", "", "", "")
+        StringFunctions.ParseVar(mstrCommands, Nothing, "-msi " & ControlChars.Quote, lstrMSI, ControlChars.Quote, Nothing, "", "", "", "", "", "", "", "", "", "", "", "", "", "")
 
         ' The value is the text between '-msi "' and the next quote, so the path must be quoted.
         ' If the switch is absent the value is empty and this job is skipped.
@@ -66,7 +66,7 @@ Module AdminSystem
         End If
 
         ' Do we want to backup up the CCMDB?
-        StringFunctions.ParseVar(mstrCommands, Nothing, "-ccmdbbackup " & Chr(34), lstrBackupDB, Chr(34), Nothing, "", "", "", "", "", "", "", "", "", "", "", "", "", "")
+        StringFunctions.ParseVar(mstrCommands, Nothing, "-ccmdbbackup " & ControlChars.Quote, lstrBackupDB, ControlChars.Quote, Nothing, "", "", "", "", "", "", "", "", "", "", "", "", "", "")
 
         If lstrBackupDB <> "" Then
             ' We want to DO a ccmdbbackup
@@ -74,7 +74,7 @@ Module AdminSystem
             Exit Sub
         End If
         ' Do we want to check a CCMDB synergy database?
-        StringFunctions.ParseVar(mstrCommands, Nothing, "-ccmdbcheck " & Chr(34), lstrCheckDB, Chr(34), Nothing, "", "", "", "", "", "", "", "", "", "", "", "", "", "")
+        StringFunctions.ParseVar(mstrCommands, Nothing, "-ccmdbcheck " & ControlChars.Quote, lstrCheckDB, ControlChars.Quote, Nothing, "", "", "", "", "", "", "", "", "", "", "", "", "", "")
 
         If lstrCheckDB <> "" Then
             ' We want to DO a ccmdbcheck

@@ -565,7 +565,7 @@ End Class
 	Public Function ToStringCRLFTAB() As String
 		' The leading tab indents the first line like the others: {"a","b"} gives tab, a, CRLF,
 		' tab, b.
-		Return Chr(9) & Me.ToStringDelim(vbCrLf & vbTab)
+		Return vbTab & Me.ToStringDelim(vbCrLf & vbTab)
 	End Function
 
 #End Region
@@ -846,9 +846,9 @@ End Class
 
 	Public Overloads Sub Add(ByRef rstrDelimitedList As String, ByVal rchrDelimiter As Char, ByVal rblnTrimSpaces As Boolean)
 		' uses new constructor
-		Dim lzStrings As New Strings(rstrDelimitedList.Replace(rchrDelimiter, Chr(3)).ToUpper, Chr(3), rblnTrimSpaces)
-		' The text is split on character 3 after the delimiter has been mapped to it, so a
-		' character 3 already in the text also separates keys. Each part then passes through Add,
+		Dim lzStrings As New Strings(rstrDelimitedList.Replace(rchrDelimiter, gcchrSeparator).ToUpper, gcchrSeparator, rblnTrimSpaces)
+		' The text is split on gcchrSeparator after the delimiter has been mapped to it, so a
+		' gcchrSeparator already in the text also separates keys. Each part then passes through Add,
 		' which drops empty parts.
 		Me.Add(lzStrings)
 	End Sub
@@ -898,7 +898,7 @@ End Class
 
 	Public Overloads Sub AddIfNotPresent(ByRef rstrDelimitedList As String, ByVal rchrDelimiter As Char, ByVal rblnTrimSpaces As Boolean)
 		' uses new constructor
-		Dim lzStrings As New Strings(rstrDelimitedList.Replace(rchrDelimiter, Chr(3)).ToUpper, Chr(3), rblnTrimSpaces)
+		Dim lzStrings As New Strings(rstrDelimitedList.Replace(rchrDelimiter, gcchrSeparator).ToUpper, gcchrSeparator, rblnTrimSpaces)
 		Me.AddIfNotPresent(lzStrings)
 	End Sub
 

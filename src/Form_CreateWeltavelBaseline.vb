@@ -473,11 +473,11 @@ Public Class Form_CreateWeltavelBaseline
             System.IO.Directory.CreateDirectory(strInstallDirectory)
             System.IO.Directory.CreateDirectory(strExitsDir)
             System.IO.File.Copy("P:\WorkAreas\propel\weltavel-" & mstrSynergyVer_Int & "\weltavel\weltavel_services\weltavel service setup\Release\Weltavel Service Setup.msi", _
-            strInstallDirectory & "\Weltavel Service Setup.msi")
+            strInstallDirectory & "\" & gcstrWeltavelServiceSetup_msi)
             System.IO.File.Copy("P:\WorkAreas\propel\weltavel-" & mstrSynergyVer_Int & "\weltavel\weltavel_installer\weltavel GUI Client setup\Release\Weltavel GUI Client Setup.msi", _
-            strInstallDirectory & "\Weltavel GUI Client Setup.msi")
+            strInstallDirectory & "\" & gcstrWeltavelGUIClientSetup_msi)
             System.IO.File.Copy("P:\WorkAreas\propel\weltavel-" & mstrSynergyVer_Int & "\weltavel\weltavel_installer\weltavel eval setup\Release\Weltavel Eval Setup.msi", _
-            strInstallDirectory & "\Weltavel Eval Setup.msi")
+            strInstallDirectory & "\" & gcstrWeltavelEvalSetup_msi)
             System.IO.File.Copy("P:\WorkAreas\propel\weltavel-" & mstrSynergyVer_Int & "\weltavel\weltavel_server_utils\weltavel server utils setup\Release\weltavel server utils setup.msi", _
             strInstallDirectory & "\weltavel server utils setup.msi")
             System.IO.File.Copy("P:\WorkAreas\propel\weltavel-" & mstrSynergyVer_Int & "\weltavel\weltavel_backend\weltavel exits\bin\weltavel exits.dll", _
@@ -553,11 +553,11 @@ Public Class Form_CreateWeltavelBaseline
 
             System.IO.Directory.CreateDirectory(strThrusterDirectory)
             System.IO.File.Copy("P:\WorkAreas\propel\weltavel-" & mstrSynergyVer_Int & "\weltavel\weltavel_services\weltavel service setup\Release\Weltavel Service Setup.msi", _
-            strThrusterDirectory & "\Weltavel Service Setup.msi")
+            strThrusterDirectory & "\" & gcstrWeltavelServiceSetup_msi)
             System.IO.File.Copy("P:\WorkAreas\propel\weltavel-" & mstrSynergyVer_Int & "\weltavel\weltavel_installer\weltavel GUI Client setup\Release\Weltavel GUI Client Setup.msi", _
-            strThrusterDirectory & "\Weltavel GUI Client Setup.msi")
+            strThrusterDirectory & "\" & gcstrWeltavelGUIClientSetup_msi)
             System.IO.File.Copy("P:\WorkAreas\propel\weltavel-" & mstrSynergyVer_Int & "\weltavel\weltavel_installer\weltavel eval setup\Release\Weltavel Eval Setup.msi", _
-            strThrusterDirectory & "\Weltavel Eval Setup.msi")
+            strThrusterDirectory & "\" & gcstrWeltavelEvalSetup_msi)
             System.IO.File.Copy("P:\WorkAreas\propel\weltavel-" & mstrSynergyVer_Int & "\weltavel\weltavel_server_utils\weltavel server utils setup\Release\weltavel server utils setup.msi", _
             strThrusterDirectory & "\weltavel server utils setup.msi")
 
@@ -671,7 +671,7 @@ Public Class Form_CreateWeltavelBaseline
 
             UpdateProgress("Copying the UDMS Plugins...")
 
-            Dim strFileName As String = "\weltavel plugins IT Dev.dll"
+            Dim strFileName As String = "\" & gcstrWeltavel_Plugins_IT_Dev
 
             ' Each target copy has its own Try, so a failed copy is reported and the rest still
             ' run. Cancel at any prompt ends the whole run and leaves the step unmarked.
@@ -681,7 +681,7 @@ Public Class Form_CreateWeltavelBaseline
                 ' does not throw when the file is absent. The later copies pass True to overwrite
                 ' instead.
                 System.IO.File.Delete(strPluginsDir & strFileName)
-                System.IO.File.Copy(strWeltavelPlugins & "\weltavel plugins IT Dev\bin\weltavel plugins IT Dev.dll", strPluginsDir & strFileName)
+                System.IO.File.Copy(strWeltavelPlugins & "\" & gcstrWeltavel_Plugins_IT_DevFull, strPluginsDir & strFileName)
                 If OKToContinue("Plugins copied to : " & strPluginsDir) = False Then Exit Sub
             Catch ex As Exception
                 MsgBox("Oops : " & ex.ToString)

@@ -152,7 +152,7 @@ Partial Public Class Form_InstallWeltavel
             ' runs.
             mzServerVariables.UpLoadDirectory = mzServerVariables.UpLoadDirectoryRoot & "\" & strWeltavelRelease
             mzServerVariables.InstallDirectory = mzServerVariables.InstallDirectoryRoot & "\" & strWeltavelRelease
-            mzServerVariables.InstallDirectoryPluginsITDev = mzServerVariables.InstallDirectory & "\" & "Plugins ITDEV " & strWeltavelRelease
+            mzServerVariables.InstallDirectoryPluginsITDev = mzServerVariables.InstallDirectory & "\" & gcstrWeltavel_Plugins_IT_Dev_InstallSubDir & " " & strWeltavelRelease
 
             ' Only the build number is checked here; an empty release still passes.
             If txtBuildVersion_z.Text = "" Then
@@ -195,9 +195,9 @@ Partial Public Class Form_InstallWeltavel
                 System.IO.Directory.CreateDirectory(mzServerVariables.DownloadDirectory)
                 ' Overwrite is on, so running the same build again replaces the published
                 ' packages.
-                System.IO.File.Copy(mzServerVariables.InstallDirectory & "\" & "Weltavel GUI Client Setup.msi", mzServerVariables.DownloadDirectory & "\" & "Client" & strWeltavelRelease_ForDatabaseFilename & ".msi", True)
-                System.IO.File.Copy(mzServerVariables.InstallDirectory & "\" & "Weltavel Eval Setup.msi", mzServerVariables.DownloadDirectory & "\" & "Eval" & strWeltavelRelease_ForDatabaseFilename & ".msi", True)
-                System.IO.File.Copy(mzServerVariables.InstallDirectory & "\" & "Weltavel Server Utils Setup.msi", mzServerVariables.DownloadDirectory & "\" & "Utils" & strWeltavelRelease_ForDatabaseFilename & ".msi", True)
+                System.IO.File.Copy(mzServerVariables.InstallDirectory & "\" & gcstrWeltavelGUIClientSetup_msi, mzServerVariables.DownloadDirectory & "\" & gcstrWeltavelGUIClientSetup_msiDownloadName & strWeltavelRelease_ForDatabaseFilename & ".msi", True)
+                System.IO.File.Copy(mzServerVariables.InstallDirectory & "\" & gcstrWeltavelEvalSetup_msi, mzServerVariables.DownloadDirectory & "\" & gcstrWeltavelEvalSetup_msiDownloadName & strWeltavelRelease_ForDatabaseFilename & ".msi", True)
+                System.IO.File.Copy(mzServerVariables.InstallDirectory & "\" & gcstrWeltavelServerUtilsSetup_msi, mzServerVariables.DownloadDirectory & "\" & gcstrWeltavelServerUtilsSetup_msiDownloadName & strWeltavelRelease_ForDatabaseFilename & ".msi", True)
 
                 UpdateProgress("Weltavel GUI, Eval and Server Utils copied to Download dir : " & mzServerVariables.DownloadDirectory)
 
@@ -229,13 +229,13 @@ Partial Public Class Form_InstallWeltavel
 
                 FileOperations.OpenFile(mzServerVariables.InstallDirectory)
 
-                FileOperations.OpenFile(mzServerVariables.InstallDirectory & "\" & "Weltavel Server Utils Setup.msi")
+                FileOperations.OpenFile(mzServerVariables.InstallDirectory & "\" & gcstrWeltavelServerUtilsSetup_msi)
                 ' The message box holds the run until the operator confirms this installer has
                 ' finished, before the next one is opened.
                 MsgBox("Click when Server Utililities Update is complete")
                 UpdateProgress("Weltavel Server Utils Installed")
 
-                FileOperations.OpenFile(mzServerVariables.InstallDirectory & "\" & "Weltavel Service Setup.msi")
+                FileOperations.OpenFile(mzServerVariables.InstallDirectory & "\" & gcstrWeltavelServiceSetup_msi)
                 MsgBox("Click when Weltavel Server Setup is complete")
                 MsgBox("Were there any bespoke Weltavel Exits on this server that now need to be replaced?")
 
@@ -243,9 +243,9 @@ Partial Public Class Form_InstallWeltavel
 
                 ' Answering No opens the standard GUI client; Yes opens the Eval setup.
                 If MsgBox("Would you prefer to install the Evaluation version of Weltavel (which allows a local server) as opposed to the standard GUI (cannot run with a local server)", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
-                    FileOperations.OpenFile(mzServerVariables.InstallDirectory & "\" & "Weltavel GUI Client Setup.msi")
+                    FileOperations.OpenFile(mzServerVariables.InstallDirectory & "\" & gcstrWeltavelGUIClientSetup_msi)
                 Else
-                    FileOperations.OpenFile(mzServerVariables.InstallDirectory & "\" & "Weltavel Eval Setup.msi")
+                    FileOperations.OpenFile(mzServerVariables.InstallDirectory & "\" & gcstrWeltavelEvalSetup_msi)
                 End If
 
                 MsgBox("Click when Weltavel Client install is complete")
@@ -271,14 +271,14 @@ Partial Public Class Form_InstallWeltavel
 
                     ' Overwrites the DLL in each master folder, and each folder must already
                     ' exist. The first failure aborts the loop through the outer Catch.
-                    System.IO.File.Copy(mzServerVariables.InstallDirectoryPluginsITDev & "\" & "weltavel plugins IT Dev.dll", strMasterDir & "\" & "weltavel plugins IT Dev.dll", True)
+                    System.IO.File.Copy(mzServerVariables.InstallDirectoryPluginsITDev & "\" & gcstrWeltavel_Plugins_IT_Dev, strMasterDir & "\" & gcstrWeltavel_Plugins_IT_Dev, True)
 
 
                     ' strFilesCopied starts as Nothing, which VB concatenation treats as an empty
                     ' string.
                     strFilesCopied = strFilesCopied & vbTab & strMasterDir & vbCrLf
                 Next
-                strMsg = "Plugins: " & vbCrLf & "    weltavel plugins IT Dev.dll" & vbCrLf & vbCrLf & "Copied from:" & vbCrLf & mzServerVariables.InstallDirectoryPluginsITDev & vbCrLf & vbCrLf & "Copied to:" & vbCrLf & strFilesCopied
+                strMsg = "Plugins: " & vbCrLf & "    " & gcstrWeltavel_Plugins_IT_Dev & vbCrLf & vbCrLf & "Copied from:" & vbCrLf & mzServerVariables.InstallDirectoryPluginsITDev & vbCrLf & vbCrLf & "Copied to:" & vbCrLf & strFilesCopied
                 UpdateProgress(strMsg)
 
                 If OKToContinue("Plugins copied") = False Then

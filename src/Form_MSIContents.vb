@@ -22,7 +22,7 @@ Public Class Form_MSIContents
 #End Region
 
     Private Sub MSIContents_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        txtMSICommand.Text = "P:\Software\MSIs\MSI Console\MsiConsole\Debug\MsiConsole.exe"
+        txtMSICommand.Text = mcstrMSIConsole
         ' These are file names only; cmdGo appends the chosen one to txtMSIPath when that path is
         ' a directory.
         cboMSIFile.Items.Add("Weltavel Service Setup.msi")

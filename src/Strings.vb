@@ -85,11 +85,11 @@ Public Class SerializedData
     End Sub
 
     ''' <summary>
-    ''' Uses the same Chr(1)/Chr(2) defaults as ToString(), so the two round-trip.
+    ''' Uses the same gcchrStartField/gcchrEndField defaults as ToString(), so the two round-trip.
     ''' </summary>
     Public Sub New(ByVal rstrSerializedString As String)
 
-        Me.New(rstrSerializedString, Chr(1), Chr(2))
+        Me.New(rstrSerializedString, gcchrStartField, gcchrEndField)
 
     End Sub
 
@@ -97,9 +97,9 @@ Public Class SerializedData
 
 #Region "String Conversion"
     ''' <summary>
-    ''' Values are written as they are. Example: values "a" and "b" give
-    ''' Chr(1)"a"Chr(2)Chr(1)"b"Chr(2). A value that holds balanced marker pairs still reads back as
-    ''' one field.
+    ''' Values are written as they are. Example: values "a" and "b" give gcchrStartField, a,
+    ''' gcchrEndField, gcchrStartField, b, gcchrEndField. A value that holds balanced marker pairs
+    ''' still reads back as one field.
     ''' </summary>
     Public Overloads Function ToString(ByVal rchrStartField As Char, _
                                         ByVal rchrEndField As Char) As String
@@ -119,7 +119,7 @@ Public Class SerializedData
 
     Public Overrides Function ToString() As String
 
-        Return Me.ToString(Chr(1), Chr(2))
+        Return Me.ToString(gcchrStartField, gcchrEndField)
 
     End Function
 
@@ -174,8 +174,8 @@ Public Class SerializedObject
     End Sub
 
     ''' <summary>
-    ''' Same state machine as SerializedData with fixed Chr(1)/Chr(2). lintFieldLevel counts
-    ''' top-level fields to route them into class name, base, then values.
+    ''' Same state machine as SerializedData with fixed gcchrStartField/gcchrEndField.
+    ''' lintFieldLevel counts top-level fields to route them into class name, base, then values.
     ''' </summary>
     Public Sub New(ByVal rstrSerializedString As String)
 
@@ -197,7 +197,7 @@ Public Class SerializedObject
             Select Case lintState
                 Case 0
                     ' We're not in a Field
-                    If lchrC = Chr(1) Then
+                    If lchrC = gcchrStartField Then
                         ' Ignore it but indicate we're in a field
                         lintState = 1
                     Else
@@ -208,7 +208,7 @@ Public Class SerializedObject
 
                 Case 1
                     ' We're in a "Level 1 Field"
-                    If lchrC = Chr(2) Then
+                    If lchrC = gcchrEndField Then
                         ' Field Count (2nd Level)
                         ' -----------
                         ' 1              - Class Name
@@ -235,16 +235,16 @@ Public Class SerializedObject
                         lintState = 0
                     Else
                         lstrbValue.Append(lchrC)
-                        If lchrC = Chr(1) Then
+                        If lchrC = gcchrStartField Then
                             lintState = 2
                         End If
                     End If
                 Case Else
                     ' We're in a Field but nested more than one level
                     lstrbValue.Append(lchrC)
-                    If lchrC = Chr(1) Then
+                    If lchrC = gcchrStartField Then
                         lintState += 1
-                    ElseIf lchrC = Chr(2) Then
+                    ElseIf lchrC = gcchrEndField Then
                         lintState -= 1
                     End If
             End Select
@@ -275,11 +275,11 @@ Public Class SerializedObject
         ' 2              - Serialized Base Class (If any)
         ' 3 - Ubound(...)- The Values
 
-        lstrbSerializedString.Append(Chr(1) & mstrClassName & Chr(2) & Chr(1) & lstrBaseClass & Chr(2))
+        lstrbSerializedString.Append(gcchrStartField & mstrClassName & gcchrEndField & gcchrStartField & lstrBaseClass & gcchrEndField)
         For Each lstrValue In mzValues
-            lstrbSerializedString.Append(Chr(1))
+            lstrbSerializedString.Append(gcchrStartField)
             lstrbSerializedString.Append(lstrValue)
-            lstrbSerializedString.Append(Chr(2))
+            lstrbSerializedString.Append(gcchrEndField)
         Next lstrValue
 
         Return lstrbSerializedString.ToString

@@ -134,7 +134,7 @@ Friend Class SynergyFunctions
 
         lstrDisplay = mstrOutput & vbCrLf & vbCrLf
         lstrDisplay = lstrDisplay.Replace("#lf#", vbCrLf)
-        lstrDisplay = lstrDisplay.Replace("#tab#", Chr(9))
+        lstrDisplay = lstrDisplay.Replace("#tab#", vbTab)
 
         mstrCmd = "task /show objects " & rstrTaskNo
         lzRunProcess.StartProcess(mcstrCCM, mstrCmd)
@@ -284,9 +284,9 @@ Friend Class SynergyFunctions
         lzRunProcess.StartProcess(mcstrCCM, mstrCmd)
 
         lstrOutput = lzRunProcess.Output
-        ' Lines are split on CRLF only, by swapping each pair for Chr(3) first. The third line
-        ' (index 2) holds the work area settings, and fewer than three lines returns 8.
-        Dim lstrSeparatedStrings() As String = lstrOutput.Replace(vbCrLf, Chr(3)).Split(Chr(3))
+        ' Lines are split on CRLF only, by swapping each pair for gcchrSeparator first. The third
+        ' line (index 2) holds the work area settings, and fewer than three lines returns 8.
+        Dim lstrSeparatedStrings() As String = lstrOutput.Replace(vbCrLf, gcchrSeparator).Split(gcchrSeparator)
         If lstrSeparatedStrings.Length < 3 Then
             Return 8
         End If
@@ -403,7 +403,7 @@ Friend Class SynergyFunctions
 
         lstrOutputPost = vbCrLf & "ccmdb backup end time : " & Now
         Dim lstrBreaker As String = vbCrLf & "______________________________________________________" & vbCrLf
-        rstrLogContents = lstrOutputPre & "C:\Program Files\Telelogic\CM Synergy 6.3\bin\ccmdb.exe " & mstrCmd & vbCrLf
+        rstrLogContents = lstrOutputPre & mcstrCCMdb & " " & mstrCmd & vbCrLf
         If lstrError.Length > 0 Then
             rstrLogContents = rstrLogContents & lstrError & vbCrLf
         End If
