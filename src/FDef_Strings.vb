@@ -247,14 +247,14 @@ End Class
 #Region " ADD MEMBERS "
 
 	Public Sub Add(ByRef rstrString As String)
-		MyBase.Add(CType(rstrString, Object))
+		MyBase.Add(rstrString)
 	End Sub
 
 	Public Sub Add(ByRef rzStrings As Strings)
 		If rzStrings Is Nothing Then Exit Sub
 		Dim lstrString As String
 		For Each lstrString In rzStrings
-			MyBase.Add(CType(lstrString, Object))
+			MyBase.Add(lstrString)
 		Next
 	End Sub
 
@@ -262,7 +262,7 @@ End Class
 		If rzArrayList Is Nothing Then Exit Sub
 		Dim lstrString As String
 		For Each lstrString In rzArrayList
-			MyBase.Add(CType(lstrString, Object))
+			MyBase.Add(lstrString)
 		Next
 	End Sub
 
@@ -270,7 +270,7 @@ End Class
 		If rstrString Is Nothing Then Exit Sub
 		Dim lstring As String
 		For Each lstring In rstrString
-			MyBase.Add(CType(lstring, Object))
+			MyBase.Add(lstring)
 		Next
 	End Sub
 
@@ -294,7 +294,7 @@ End Class
 		' Contains compares string values, case-sensitive. Each add checks the list as it grows,
 		' so duplicates inside the input collapse too: adding "a,b,a" to an empty list gives a and
 		' b.
-		If Not MyBase.Contains(CType(rstrString, Object)) Then MyBase.Add(CType(rstrString, Object))
+		If Not MyBase.Contains(rstrString) Then MyBase.Add(rstrString)
 	End Sub
 
 	Public Sub AddIfNotPresent(ByRef rzStrings As Strings)
@@ -975,7 +975,7 @@ End Class
 	Public Function ToStrings() As Strings
 		' Returns this same object, not a copy. Add called through the result is Strings.Add, so
 		' items added that way are neither upper-cased nor checked for empty.
-		Return CType(Me, Strings)
+		Return Me
 	End Function
 
 #End Region

@@ -233,9 +233,6 @@ Public Class Form_CreateWeltavelBaseline
         AppendTextToLogfile("Create Weltavel Baseline : " & strVersion_xyz, "")
 
         Dim strOutput As String
-        Dim strError As String
-        Dim intExitCode As Integer
-        Dim intJ As Integer
 
 
         '  Preliminary Checks

@@ -133,13 +133,10 @@ Partial Public Class Form_InstallWeltavel
     Private Sub InstallWeltavel()
         Dim strWeltavelRelease As String
         Dim strWeltavelRelease_ForDatabaseFilename As String
-        Dim strTimeStamp As String
         Dim strDirectory As String
 
-        Dim strMasterDir As String
         Try
 
-            strTimeStamp = Format(Now, "yyyyMMdd")
             ' From release "3.0" and build "36" this gives "3.0Build36", which is used as the
             ' folder name.
             strWeltavelRelease = txtRelease_xy.Text & "Build" & txtBuildVersion_z.Text
@@ -267,16 +264,14 @@ Partial Public Class Form_InstallWeltavel
                 ' reports and prompts.
                 For Each strDirectory In mzServerVariables.PlugMasterDirectories
 
-                    strMasterDir = strDirectory
-
                     ' Overwrites the DLL in each master folder, and each folder must already
                     ' exist. The first failure aborts the loop through the outer Catch.
-                    System.IO.File.Copy(mzServerVariables.InstallDirectoryPluginsITDev & "\" & gcstrWeltavel_Plugins_IT_Dev, strMasterDir & "\" & gcstrWeltavel_Plugins_IT_Dev, True)
+                    System.IO.File.Copy(mzServerVariables.InstallDirectoryPluginsITDev & "\" & gcstrWeltavel_Plugins_IT_Dev, strDirectory & "\" & gcstrWeltavel_Plugins_IT_Dev, True)
 
 
                     ' strFilesCopied starts as Nothing, which VB concatenation treats as an empty
                     ' string.
-                    strFilesCopied = strFilesCopied & vbTab & strMasterDir & vbCrLf
+                    strFilesCopied = strFilesCopied & vbTab & strDirectory & vbCrLf
                 Next
                 strMsg = "Plugins: " & vbCrLf & "    " & gcstrWeltavel_Plugins_IT_Dev & vbCrLf & vbCrLf & "Copied from:" & vbCrLf & mzServerVariables.InstallDirectoryPluginsITDev & vbCrLf & vbCrLf & "Copied to:" & vbCrLf & strFilesCopied
                 UpdateProgress(strMsg)

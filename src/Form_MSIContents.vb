@@ -69,7 +69,6 @@ Public Class Form_MSIContents
 	Private Sub cmdGo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGo.Click
         'ccmmsiconsole "c:\temp\weltavel_client_setup_006.msi" a
         Dim lstrMSIFile As String
-        Dim lintRetVal As Integer
 
         ' txtMSIPath may name either the MSI file itself or the folder that holds it.
         If Not System.IO.File.Exists(txtMSIPath.Text) AndAlso _
@@ -94,26 +93,17 @@ Public Class Form_MSIContents
             Return
         End If
 
-        lintRetVal = RunMSIConsole(lstrMSIFile)
+        RunMSIConsole(lstrMSIFile)
 
     End Sub
 
     Function RunMSIConsole(ByVal rstrMSIFile As String) As Integer
-        Dim lintRetVal As Integer
-        Dim lsngFiles As Integer
         Dim lstrError As String
         Dim lstrFileName As String
-        Dim lstrInnerString As String
-        Dim llngFileNo As Integer
         Dim lstrFileType As String
         Dim lstrOuterString As String
-        Dim lstrDesc As String
         Dim lstrSize As String
-        Dim lstrDate As String
-        Dim lstrTime As String
         Dim lstrVersion As String
-        Dim lstrCRC As String
-        Dim lstrGUID As String
         Dim larrstrOutput() As String
         Dim lstrOutput As String
         Dim lobjRunProcess As RunProcess

@@ -113,7 +113,7 @@ Public Module GeneralWeltavelFunctions
 
             For lintLoop = 0 To lMatches.Count - 1
                 rzNonMatches.Add(rstrTextToSplit.Substring(lintStartPos, lMatches(lintLoop).Index - lintStartPos))
-                rzMatches.Add(lMatches(lintLoop).Value.ToString)
+                rzMatches.Add(lMatches(lintLoop).Value)
                 lintStartPos = lMatches(lintLoop).Index + lMatches(lintLoop).Length
             Next
             rzNonMatches.Add(rstrTextToSplit.Substring(lintStartPos))

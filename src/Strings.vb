@@ -33,7 +33,6 @@ Public Class SerializedData
         Dim lchrValues() As Char
         Dim lintState As Integer
         Dim lstrbValue As System.Text.StringBuilder
-        Dim llngLoop As Integer
         Dim lchrC As Char
 
         lchrValues = rstrSerializedString.ToCharArray
@@ -185,7 +184,6 @@ Public Class SerializedObject
         Dim lintState As Integer
         Dim lintFieldLevel As Integer
         Dim lstrbValue As System.Text.StringBuilder
-        Dim llngLoop As Integer
         Dim lchrC As Char
 
         lchrValues = rstrSerializedString.ToCharArray

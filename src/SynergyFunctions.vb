@@ -34,7 +34,7 @@ Friend Class SynergyFunctions
         If lzRunProcess.ExitCode = 0 Then
             ' Trims trailing line-feed and carriage-return characters. On a nonzero exit code the
             ' role argument is left unchanged.
-            rstrRole = lzRunProcess.Output.TrimEnd(CType(Chr(10) & Chr(13), Char()))
+            rstrRole = lzRunProcess.Output.TrimEnd(ControlChars.Lf, ControlChars.Cr)
         End If
         Return lzRunProcess.ExitCode
     End Function
@@ -63,7 +63,7 @@ Friend Class SynergyFunctions
         mstrOutput = lzRunProcess.Output
         mstrError = lzRunProcess.Error
         If lzRunProcess.ExitCode = 0 Then
-            ZalvaRen.Utilities.StringFunctions.ParseVar(lzRunProcess.Output.ToString, Nothing, "Task ", rstrTask_Created, _
+            ZalvaRen.Utilities.StringFunctions.ParseVar(lzRunProcess.Output, Nothing, "Task ", rstrTask_Created, _
                                     " created")
         End If
         rstrTask_Created = rstrTask_Created.Trim

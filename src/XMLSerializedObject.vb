@@ -40,8 +40,7 @@ Public Class XMLSerializedObject
     Public ReadOnly Property SerializedBaseClass() As XMLSerializedObject
         Get
             ' A missing BaseClass still yields a wrapper around Nothing, not Nothing itself.
-            Dim lzXMLSerializedObject As New XMLSerializedObject(mzNode.SelectSingleNode("SO/BaseClass"))
-            Return lzXMLSerializedObject
+            Return New XMLSerializedObject(mzNode.SelectSingleNode("SO/BaseClass"))
         End Get
     End Property
 
@@ -50,9 +49,7 @@ Public Class XMLSerializedObject
     ''' key gives a wrapper around Nothing.
     ''' </summary>
     Public Function GetSerializedObject(ByVal rstrKey As String) As XMLSerializedObject
-        Dim lzXMLSerializedObject As New XMLSerializedObject(mzNode.SelectSingleNode("SO/Values/" & rstrKey))
-
-        Return lzXMLSerializedObject
+        Return New XMLSerializedObject(mzNode.SelectSingleNode("SO/Values/" & rstrKey))
     End Function
 
     Public Function GetSerializedObjects() As XMLSerializedObjectList
@@ -167,7 +164,7 @@ Public Class myServiceController
             ' If this throws, the message is shown and the controller field stays Nothing.
             mServiceController = New ServiceController(rstrServiceName)
         Catch lzEx As Exception
-            MsgBox(lzEx.Message.ToString, MsgBoxStyle.Critical)
+            MsgBox(lzEx.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 
