@@ -125,7 +125,7 @@ Public MustInherit Class KeyedCollectionBase
     ''' ArgumentNullException rather than KeyNotFoundException.
     ''' </summary>
     Public Overridable Sub MoveToStart(ByVal rstrKey As String)
-        Dim lstrItemCopy As Object
+        Dim loItemCopy As Object
         Dim lstrUpperKey As String
 
         If rstrKey <> "" Then
@@ -135,9 +135,9 @@ Public MustInherit Class KeyedCollectionBase
             Throw New KeyNotFoundException(Me.GetType(), lstrUpperKey)
         End If
 
-        lstrItemCopy = mzValues.Item(lstrUpperKey)
+        loItemCopy = mzValues.Item(lstrUpperKey)
         Remove(lstrUpperKey)
-        AddItemAfter(lstrItemCopy, lstrUpperKey, 0)
+        AddItemAfter(loItemCopy, lstrUpperKey, 0)
     End Sub
 
     ''' <summary>
@@ -145,7 +145,7 @@ Public MustInherit Class KeyedCollectionBase
     ''' move.
     ''' </summary>
     Public Overridable Sub MoveToEnd(ByVal rstrKey As String)
-        Dim lstrItemCopy As Object
+        Dim loItemCopy As Object
         Dim lstrUpperKey As String
 
         If rstrKey <> "" Then
@@ -154,9 +154,9 @@ Public MustInherit Class KeyedCollectionBase
         If Not mzValues.ContainsKey(lstrUpperKey) Then
             Throw New KeyNotFoundException(Me.GetType(), lstrUpperKey)
         End If
-        lstrItemCopy = mzValues.Item(lstrUpperKey)
+        loItemCopy = mzValues.Item(lstrUpperKey)
         Remove(lstrUpperKey)
-        AddItem(lstrItemCopy, lstrUpperKey)
+        AddItem(loItemCopy, lstrUpperKey)
     End Sub
 
     ''' <summary>
@@ -164,7 +164,7 @@ Public MustInherit Class KeyedCollectionBase
     ''' after this one has been taken out.
     ''' </summary>
     Public Sub MoveToAfterItem(ByVal rstrKey As String, ByVal rintAddAfterPosition As Integer)
-        Dim lstrItemCopy As Object
+        Dim loItemCopy As Object
         Dim lstrUpperKey As String
 
         If rstrKey <> "" Then
@@ -176,9 +176,9 @@ Public MustInherit Class KeyedCollectionBase
         If Count <= rintAddAfterPosition Then
             MoveToEnd(rstrKey)
         Else
-            lstrItemCopy = mzValues.Item(lstrUpperKey)
+            loItemCopy = mzValues.Item(lstrUpperKey)
             Remove(rstrKey)
-            AddItemAfter(lstrItemCopy, rstrKey, rintAddAfterPosition)
+            AddItemAfter(loItemCopy, rstrKey, rintAddAfterPosition)
         End If
     End Sub
 

@@ -545,17 +545,17 @@ End Class
 
 	Public Function ToStringDelim(ByVal rstrDelimiter As String) As String
 		If Me.Count = 0 Then Return ""
-		Dim lstrBuider As New System.Text.StringBuilder
+		Dim lstrbBuilder As New System.Text.StringBuilder
 		Dim lstrItem As String
 		For Each lstrItem In Me
-			lstrBuider.Append(lstrItem & rstrDelimiter)
+			lstrbBuilder.Append(lstrItem & rstrDelimiter)
 		Next
 		' Every item is followed by the delimiter, and the last delimiter is cut off by its
 		' length: {"a","b"} with "," becomes "a,b," and then "a,b". Items that are empty or
 		' contain the delimiter do not round-trip through the delimited constructors, which split
 		' such items and drop empty entries.
-		lstrBuider.Remove(lstrBuider.Length - rstrDelimiter.Length, rstrDelimiter.Length)
-		Return lstrBuider.ToString
+		lstrbBuilder.Remove(lstrbBuilder.Length - rstrDelimiter.Length, rstrDelimiter.Length)
+		Return lstrbBuilder.ToString
 	End Function
 
 	Public Function ToStringCRLF() As String
