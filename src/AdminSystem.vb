@@ -95,7 +95,6 @@ Module AdminSystem
         Dim lstrEMailSubject As String
         Dim lstrEMailStatus As String
         Dim lstrMessage As String
-        Dim llngRetVal As Integer
         Dim lstrOutput As String
         Dim lstrEMailBody As String
         Dim lstrLogFile As String
@@ -111,7 +110,7 @@ Module AdminSystem
             lzEmail.Body = "Starting the backup..."
             lzEmail.SendMail()
 
-            llngRetVal = lzSynergy.Ccmdb_backup(rstrSynergyDB, lstrOutput, lstrLogFile)
+            Call lzSynergy.Ccmdb_backup(rstrSynergyDB, lstrOutput, lstrLogFile)
 
             lstrEMailBody = "User : " & Environment.UserName & ControlChars.CrLf
             lstrEMailBody = lstrEMailBody & "Machine : " & Environment.MachineName & ControlChars.CrLf

@@ -13,7 +13,6 @@ Module AdminSystemCommon
     ''' </summary>
     Public Sub CompareWeltavelProjects(ByVal rstrVer1 As String, ByVal rstrVer2 As String)
         Dim lstrOut As String
-        Dim lstrOut_Format As String
 
         Dim lzSynergy As New SynergyFunctions
 

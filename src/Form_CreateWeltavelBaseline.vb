@@ -201,7 +201,6 @@ Public Class Form_CreateWeltavelBaseline
 
         Dim strDateCurrent As String = Format(Now(), "yyyyMMdd")
         Dim strVersion_xyz As String
-        Dim strBuildVersion_x_y_z As String
         Dim strInstallDirectory As String
         Dim strPluginsDir As String
         Dim strExitsDir As String
